@@ -336,6 +336,7 @@ Partial Public Class ComPorts
                                     GD_Panel.GetInstance().TextBox3.Text = MsgPart
                                 End If
                             End If
+                            ArgCount = ArgCount + 1
 
                             ' The fourth field is everything after the third comma, extra commas
                             ' included. It is shown in TextBox4 but not assigned to the device

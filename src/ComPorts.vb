@@ -11,28 +11,6 @@ Partial Public Class ComPorts
     Private Const MaxTxQueueLen As Integer = 20
     Private Const MaxSteps As Integer = 16
 
-    'KEEP in SYNC with the Arduino code!
-    Structure DeviceGeneralInfo
-        Dim address As Integer
-        Dim firmwareVersion As String
-    End Structure
-
-    Structure DeviceProcessInfo
-        Dim address As Integer
-        Dim processName As String
-        Dim authorName As String
-    End Structure
-
-    'type I should use for the command.
-    Structure CommandInfo
-
-        Dim NumOfArg As Integer 'number of arguments in command
-        Dim Command As String  'command to PI TC
-        Dim Arguments() As String   'list of the arguments
-        Dim ValidationField As String   'to check the validity of command
-
-    End Structure
-
     Friend Shared Event UserInterfaceData As UserInterfaceDataEventHandler
     Friend Shared comPortExists As Boolean
     Friend Shared myPortNames() As String
@@ -627,10 +605,10 @@ Partial Public Class ComPorts
         If Len(myCommandInfo.Command) > 0 Then
             Select Case myCommandInfo.Command
                 Case "f"  'F:interrogate devise <addrs >, af OR at r format only
-                    Process_F_Message(SemiClipRxString)
+                    Process_FD_Message(SemiClipRxString)
 
                 Case "g" 'G: open device <addrs > OR at r format only
-                    ProcessRxMessage = Process_G_Message(SemiClipRxString)
+                    ProcessRxMessage = Process_GD_Message(SemiClipRxString)
 
                 Case "mr"
 
@@ -677,8 +655,48 @@ Partial Public Class ComPorts
                 Case "d"  'Device name
                     Process_D_Message(SemiClipRxString)
 
-                Case "c"  'communication setting
-                    Process_C_Message(SemiClipRxString)
+                Case "c"  'communication setting; f, p, l and t are read as CS replies
+                    If myCommandInfo.Arguments(0) = "f" Or myCommandInfo.Arguments(0) = "p" Or myCommandInfo.Arguments(0) = "l" Or myCommandInfo.Arguments(0) = "t" Then
+                        Process_CS_Message(SemiClipRxString)
+                    Else
+                        Process_C_Message(SemiClipRxString)
+                    End If
+
+                Case "cs"
+                    Process_CS_Message(SemiClipRxString)
+
+                Case "di"
+                    Process_DI_Message(SemiClipRxString)
+
+                Case "s"
+                    Process_S_Message(SemiClipRxString)
+
+                Case "ta"  'Temperature alarm
+                    Process_TA_Message(SemiClipRxString)
+
+                Case "pa"  'Pressure alarm
+                    Process_PA_Message(SemiClipRxString)
+
+                Case "p"
+                    Process_P_Message(SemiClipRxString)
+
+                Case "sc"
+                    Process_SC_Message(SemiClipRxString)
+
+                Case "ft"
+                    Process_FT_Message(SemiClipRxString)
+
+                Case "og"  'Other gas
+                    Process_OG_Message(SemiClipRxString)
+
+                Case "ng"  'Natural gas
+                    Process_NG_Message(SemiClipRxString)
+
+                Case "de"
+                    Process_DE_Message(SemiClipRxString)
+
+                Case "l"  'LCD
+                    Process_L_Message(SemiClipRxString)
 
                 Case "z"  'Diag
                     Process_Z_Message(SemiClipRxString)

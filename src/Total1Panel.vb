@@ -1,0 +1,25 @@
+''' <summary>
+''' Settings panel for the totalizer 1, not shown by the program yet: the reply parsers write its
+''' controls only while panelInstance is set.
+''' </summary>
+Public Class Total1Panel
+    Inherits TaskPanelBase
+
+    Public Shared panelInstance As Total1Panel
+
+    Public Shared Function GetInstance() As Total1Panel
+        If panelInstance Is Nothing Then
+            panelInstance = New Total1Panel()
+        End If
+        Return panelInstance
+    End Function
+
+    Friend WithEvents CheckBox1 As New System.Windows.Forms.CheckBox
+    Friend WithEvents lblLFU As New System.Windows.Forms.Label
+    Friend WithEvents lblToalReading As New System.Windows.Forms.Label
+    Friend WithEvents lblTVEU As New System.Windows.Forms.Label
+    Friend WithEvents RadioButton1 As New System.Windows.Forms.RadioButton
+    Friend WithEvents txtAlarmHFL As New System.Windows.Forms.TextBox
+    Friend WithEvents txtAlarmLFL As New System.Windows.Forms.TextBox
+
+End Class
