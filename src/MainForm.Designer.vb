@@ -20,6 +20,7 @@ Partial Class MainForm
         Me.btnSend = New System.Windows.Forms.Button()
         Me.lblPortSettings = New System.Windows.Forms.ToolStripLabel()
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip()
+        Me.StatusStrip2 = New System.Windows.Forms.StatusStrip()
         Me.ToolStripStatusLabel1 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.ToolStripStatusLabel6 = New System.Windows.Forms.ToolStripStatusLabel()
         Me.ToolStripStatusLabel10 = New System.Windows.Forms.ToolStripStatusLabel()
@@ -37,6 +38,7 @@ Partial Class MainForm
         Me.MenuStrip1.SuspendLayout()
         Me.ToolStrip1.SuspendLayout()
         Me.StatusStrip1.SuspendLayout()
+        Me.StatusStrip2.SuspendLayout()
         Me.SuspendLayout()
         '
         'MenuStrip1
@@ -104,10 +106,17 @@ Partial Class MainForm
         '
         'StatusStrip1
         '
-        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabel1, Me.ToolStripStatusLabel6, Me.ToolStripStatusLabel10, Me.ToolStripStatusLabel11, Me.ToolStripStatusLabel12, Me.ToolStripStatusLabel13, Me.ToolStripStatusLabel14, Me.ToolStripStatusLabel15, Me.ToolStripStatus_TQ, Me.ProgressBar1})
+        Me.StatusStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabel1, Me.ToolStripStatus_TQ, Me.ProgressBar1})
         Me.StatusStrip1.Name = "StatusStrip1"
         Me.StatusStrip1.ShowItemToolTips = True
         Me.StatusStrip1.TabIndex = 4
+        '
+        'StatusStrip2
+        '
+        Me.StatusStrip2.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripStatusLabel6, Me.ToolStripStatusLabel10, Me.ToolStripStatusLabel11, Me.ToolStripStatusLabel12, Me.ToolStripStatusLabel13, Me.ToolStripStatusLabel14, Me.ToolStripStatusLabel15})
+        Me.StatusStrip2.Name = "StatusStrip2"
+        Me.StatusStrip2.SizingGrip = False
+        Me.StatusStrip2.TabIndex = 6
         '
         'ToolStripStatusLabel1
         '
@@ -169,10 +178,11 @@ Partial Class MainForm
         '
         'MainForm
         '
-        Me.ClientSize = New System.Drawing.Size(664, 520)
+        Me.ClientSize = New System.Drawing.Size(664, 540)
         Me.Controls.Add(Me.txtMonitor)
         Me.Controls.Add(Me.CommandPanel)
         Me.Controls.Add(Me.TaskPanel)
+        Me.Controls.Add(Me.StatusStrip2)
         Me.Controls.Add(Me.StatusStrip1)
         Me.Controls.Add(Me.ToolStrip1)
         Me.Controls.Add(Me.MenuStrip1)
@@ -187,6 +197,8 @@ Partial Class MainForm
         Me.ToolStrip1.PerformLayout()
         Me.StatusStrip1.ResumeLayout(False)
         Me.StatusStrip1.PerformLayout()
+        Me.StatusStrip2.ResumeLayout(False)
+        Me.StatusStrip2.PerformLayout()
         Me.ResumeLayout(False)
         Me.PerformLayout()
 
@@ -206,6 +218,7 @@ Partial Class MainForm
     Friend WithEvents btnSend As System.Windows.Forms.Button
     Friend WithEvents lblPortSettings As System.Windows.Forms.ToolStripLabel
     Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents StatusStrip2 As System.Windows.Forms.StatusStrip
     Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripStatusLabel6 As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents ToolStripStatusLabel10 As System.Windows.Forms.ToolStripStatusLabel
