@@ -9,8 +9,8 @@ Public Class JobTests
                        Dim form As MainForm = OpenMainForm()
                        SendComandToTxQueue("u")
                        Tick()
-                       form.btnRS232.PerformClick()
                        Receive("!05,U:L/MIN" & vbCr)
+                       form.btnRS232.PerformClick()
                        SendComandToTxQueue("u")
                        Tick()
 
@@ -111,7 +111,6 @@ Public Class JobTests
         OnUiThread(Sub()
                        Dim form As MainForm = OpenMainForm()
                        form.GeneralSettingsMenuItem.PerformClick()
-                       Pump(Function() FUC_Panel.panelInstance IsNot Nothing AndAlso FUC_Panel.panelInstance.SetUpCompleted)
                        Assert.Equal({"d", "b", "mr,46", "mr,48", "mr,5", "c,r"}, Queued())
 
                        For Each reply As String In {"D:0205,L:1,E", "B:80.5", "4", "1", "2", "12.5"}
@@ -138,7 +137,6 @@ Public Class JobTests
         OnUiThread(Sub()
                        Dim form As MainForm = OpenMainForm()
                        form.PressureAlarmMenuItem.PerformClick()
-                       Pump(Function() PresAlarmPanel.panelInstance IsNot Nothing AndAlso PresAlarmPanel.panelInstance.SetUpCompleted)
                        Assert.Equal({"pa,s"}, Queued())
                        Tick()
                        Receive("!05,PAS:E,68947.57,689475.7,30,1" & vbCr)

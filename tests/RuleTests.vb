@@ -110,7 +110,6 @@ Public Class RuleTests
         OnUiThread(Sub()
                        Dim form As MainForm = OpenMainForm()
                        form.PressureAlarmMenuItem.PerformClick()
-                       Pump(Function() PresAlarmPanel.panelInstance IsNot Nothing AndAlso PresAlarmPanel.panelInstance.SetUpCompleted)
                        ComPorts.TxQueueTailIndex = 0
                        Dim panel As PresAlarmPanel = PresAlarmPanel.panelInstance
 
