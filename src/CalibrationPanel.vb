@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings panel for the calibration, not shown by the program yet: the reply parsers write its
+''' Settings panel for the calibration. The Settings menu opens it; the reply parsers write its
 ''' controls only while panelInstance is set.
 ''' </summary>
 Public Class CalibrationPanel
@@ -19,5 +19,20 @@ Public Class CalibrationPanel
     Friend WithEvents txtFSrange As New System.Windows.Forms.TextBox
     Friend WithEvents txtHFcutOff As New System.Windows.Forms.TextBox
     Friend WithEvents txtLowFlowCO As New System.Windows.Forms.TextBox
+
+    Public Sub New()
+        DescriptionTextBox.Text = "Reads the calibration settings: full scale, power-on delay, low flow cutoff, calibration timer and high frequency cutoff."
+        GroupBox2.Text = "Calibration"
+        numPUDelay.Maximum = 3600
+        AddRow("Full scale flow (L/min):", txtFSrange)
+        AddRow("Power-on delay:", numPUDelay)
+        AddRow("Low flow cutoff (%FS):", txtLowFlowCO)
+        AddRow("Calibration timer:", lblCalTimer)
+        AddRow("High frequency cutoff:", txtHFcutOff)
+    End Sub
+
+    Protected Overrides Function ReadCommands() As String()
+        Return {"c,f", "c,p", "c,l", "c,t", "f", "cs,o"}
+    End Function
 
 End Class

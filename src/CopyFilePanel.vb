@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings panel for the device information, not shown by the program yet: the reply parsers write its
+''' Settings panel for the device information. The Settings menu opens it; the reply parsers write its
 ''' controls only while panelInstance is set.
 ''' </summary>
 Public Class CopyFilePanel
@@ -19,5 +19,19 @@ Public Class CopyFilePanel
     Friend WithEvents lblModelNumber As New System.Windows.Forms.Label
     Friend WithEvents lblSerialNumber As New System.Windows.Forms.Label
     Friend WithEvents lblTPOption As New System.Windows.Forms.Label
+
+    Public Sub New()
+        DescriptionTextBox.Text = "Reads the device information: serial and model numbers, device function, full scale and T/P option."
+        GroupBox2.Text = "Device Information"
+        AddRow("Serial number:", lblSerialNumber)
+        AddRow("Model number:", lblModelNumber)
+        AddRow("Device function:", lblDeviceFunction)
+        AddRow("Full scale:", lblMeterFullScale)
+        AddRow("T/P option:", lblTPOption)
+    End Sub
+
+    Protected Overrides Function ReadCommands() As String()
+        Return {"di", "mr,1", "mr,2", "mr,104", "mr,108"}
+    End Function
 
 End Class

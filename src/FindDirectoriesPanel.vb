@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings panel for the units and K-factor, not shown by the program yet: the reply parsers write its
+''' Settings panel for the units and K-factor. The Settings menu opens it; the reply parsers write its
 ''' controls only while panelInstance is set.
 ''' </summary>
 Public Class FindDirectoriesPanel
@@ -28,5 +28,24 @@ Public Class FindDirectoriesPanel
     Friend WithEvents numInternalIndex As New System.Windows.Forms.NumericUpDown
     Friend WithEvents txtUDKfactor As New System.Windows.Forms.TextBox
     Friend WithEvents txtUDUfactor As New System.Windows.Forms.TextBox
+
+    Public Sub New()
+        DescriptionTextBox.Text = "Reads the user-defined units and the K-factor: unit factor, time base, use of density, N2 rollback and the K-factor mode, table and value."
+        GroupBox2.Text = "Units and K-Factor"
+        cmbTimeBase.Items.AddRange({"Second", "Minute", "Hour"})
+        cmbKFMode.Items.AddRange({"Disabled", "Internal", "User Defined"})
+        numInternalIndex.Maximum = 100
+        AddRow("Time base:", cmbTimeBase)
+        AddRow("User unit factor:", txtUDUfactor)
+        AddRow("Use density:", chbUseDensity)
+        AddRow("N2 rollback:", CheckBox1)
+        AddRow("K-factor mode:", cmbKFMode)
+        AddRow("Internal table:", numInternalIndex, lblKFIIName)
+        AddRow("User K-factor:", txtUDKfactor)
+    End Sub
+
+    Protected Overrides Function ReadCommands() As String()
+        Return {"mr,23", "mr,22", "mr,24", "mr,49", "n", "k,s"}
+    End Function
 
 End Class

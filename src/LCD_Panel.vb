@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings panel for the LCD, not shown by the program yet: the reply parsers write its
+''' Settings panel for the LCD. The Settings menu opens it; the reply parsers write its
 ''' controls only while panelInstance is set.
 ''' </summary>
 Public Class LCD_Panel
@@ -19,5 +19,25 @@ Public Class LCD_Panel
     Friend WithEvents NumericUpDown1 As New System.Windows.Forms.NumericUpDown
     Friend WithEvents NumLCD_BL As New System.Windows.Forms.NumericUpDown
     Friend WithEvents NumLCDContrast As New System.Windows.Forms.NumericUpDown
+
+    Public Sub New()
+        DescriptionTextBox.Text = "Reads the LCD settings: mode, the LT value, contrast, backlight and the mask of what it shows."
+        GroupBox2.Text = "LCD"
+        ComboBox1.Items.AddRange({"S", "Other"})
+        NumericUpDown1.Maximum = 4095
+        NumLCDContrast.Maximum = 4095
+        NumLCD_BL.Maximum = 4095
+        AddRow("Mode:", ComboBox1)
+        AddRow("LT value:", NumericUpDown1)
+        AddRow("Contrast:", NumLCDContrast)
+        AddRow("Backlight:", NumLCD_BL)
+        For i As Integer = 0 To 12
+            AddRow("Mask bit " & i & ":", chkMask(i))
+        Next
+    End Sub
+
+    Protected Overrides Function ReadCommands() As String()
+        Return {"l,m", "l,t", "l,c", "l,b", "l,s", "mr,28"}
+    End Function
 
 End Class

@@ -10,6 +10,23 @@ Partial Class MainForm
         Me.SettingsMenu = New System.Windows.Forms.ToolStripMenuItem()
         Me.GeneralSettingsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PressureAlarmMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.AutoEventResponseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CalibrationMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeviceInformationMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.FFTSignalProcessingMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GasDataMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.GasTableMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.LCDMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.NaturalGasMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.OptionalOutputsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.OtherGasMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.PulseOutputMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.PWMSignalProcessingMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SystemEventLogMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SystemEventMaskMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.TemperatureAlarmMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.Totalizer1MenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.UnitsMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
         Me.PortLabel = New System.Windows.Forms.ToolStripLabel()
         Me.cmbPorts = New System.Windows.Forms.ToolStripComboBox()
@@ -49,7 +66,7 @@ Partial Class MainForm
         '
         'SettingsMenu
         '
-        Me.SettingsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.GeneralSettingsMenuItem, Me.PressureAlarmMenuItem})
+        Me.SettingsMenu.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.GeneralSettingsMenuItem, Me.PressureAlarmMenuItem, Me.AutoEventResponseMenuItem, Me.CalibrationMenuItem, Me.DeviceInformationMenuItem, Me.FFTSignalProcessingMenuItem, Me.GasDataMenuItem, Me.GasTableMenuItem, Me.LCDMenuItem, Me.NaturalGasMenuItem, Me.OptionalOutputsMenuItem, Me.OtherGasMenuItem, Me.PulseOutputMenuItem, Me.PWMSignalProcessingMenuItem, Me.SystemEventLogMenuItem, Me.SystemEventMaskMenuItem, Me.TemperatureAlarmMenuItem, Me.Totalizer1MenuItem, Me.UnitsMenuItem})
         Me.SettingsMenu.Name = "SettingsMenu"
         Me.SettingsMenu.Text = "Settings"
         '
@@ -62,6 +79,91 @@ Partial Class MainForm
         '
         Me.PressureAlarmMenuItem.Name = "PressureAlarmMenuItem"
         Me.PressureAlarmMenuItem.Text = "Pressure Alarm"
+        '
+        'AutoEventResponseMenuItem
+        '
+        Me.AutoEventResponseMenuItem.Name = "AutoEventResponseMenuItem"
+        Me.AutoEventResponseMenuItem.Text = "Auto Event Response"
+        '
+        'CalibrationMenuItem
+        '
+        Me.CalibrationMenuItem.Name = "CalibrationMenuItem"
+        Me.CalibrationMenuItem.Text = "Calibration"
+        '
+        'DeviceInformationMenuItem
+        '
+        Me.DeviceInformationMenuItem.Name = "DeviceInformationMenuItem"
+        Me.DeviceInformationMenuItem.Text = "Device Information"
+        '
+        'FFTSignalProcessingMenuItem
+        '
+        Me.FFTSignalProcessingMenuItem.Name = "FFTSignalProcessingMenuItem"
+        Me.FFTSignalProcessingMenuItem.Text = "FFT Signal Processing"
+        '
+        'GasDataMenuItem
+        '
+        Me.GasDataMenuItem.Name = "GasDataMenuItem"
+        Me.GasDataMenuItem.Text = "Gas Data"
+        '
+        'GasTableMenuItem
+        '
+        Me.GasTableMenuItem.Name = "GasTableMenuItem"
+        Me.GasTableMenuItem.Text = "Gas Table"
+        '
+        'LCDMenuItem
+        '
+        Me.LCDMenuItem.Name = "LCDMenuItem"
+        Me.LCDMenuItem.Text = "LCD"
+        '
+        'NaturalGasMenuItem
+        '
+        Me.NaturalGasMenuItem.Name = "NaturalGasMenuItem"
+        Me.NaturalGasMenuItem.Text = "Natural Gas"
+        '
+        'OptionalOutputsMenuItem
+        '
+        Me.OptionalOutputsMenuItem.Name = "OptionalOutputsMenuItem"
+        Me.OptionalOutputsMenuItem.Text = "Optional Outputs"
+        '
+        'OtherGasMenuItem
+        '
+        Me.OtherGasMenuItem.Name = "OtherGasMenuItem"
+        Me.OtherGasMenuItem.Text = "Other Gas"
+        '
+        'PulseOutputMenuItem
+        '
+        Me.PulseOutputMenuItem.Name = "PulseOutputMenuItem"
+        Me.PulseOutputMenuItem.Text = "Pulse Output"
+        '
+        'PWMSignalProcessingMenuItem
+        '
+        Me.PWMSignalProcessingMenuItem.Name = "PWMSignalProcessingMenuItem"
+        Me.PWMSignalProcessingMenuItem.Text = "Pulse-Width Signal Processing"
+        '
+        'SystemEventLogMenuItem
+        '
+        Me.SystemEventLogMenuItem.Name = "SystemEventLogMenuItem"
+        Me.SystemEventLogMenuItem.Text = "System Event Log"
+        '
+        'SystemEventMaskMenuItem
+        '
+        Me.SystemEventMaskMenuItem.Name = "SystemEventMaskMenuItem"
+        Me.SystemEventMaskMenuItem.Text = "System Event Mask"
+        '
+        'TemperatureAlarmMenuItem
+        '
+        Me.TemperatureAlarmMenuItem.Name = "TemperatureAlarmMenuItem"
+        Me.TemperatureAlarmMenuItem.Text = "Temperature Alarm"
+        '
+        'Totalizer1MenuItem
+        '
+        Me.Totalizer1MenuItem.Name = "Totalizer1MenuItem"
+        Me.Totalizer1MenuItem.Text = "Totalizer 1"
+        '
+        'UnitsMenuItem
+        '
+        Me.UnitsMenuItem.Name = "UnitsMenuItem"
+        Me.UnitsMenuItem.Text = "Units and K-Factor"
         '
         'ToolStrip1
         '
@@ -208,6 +310,23 @@ Partial Class MainForm
     Friend WithEvents SettingsMenu As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents GeneralSettingsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PressureAlarmMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AutoEventResponseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CalibrationMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeviceInformationMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FFTSignalProcessingMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GasDataMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GasTableMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LCDMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NaturalGasMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OptionalOutputsMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OtherGasMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PulseOutputMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PWMSignalProcessingMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SystemEventLogMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SystemEventMaskMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TemperatureAlarmMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Totalizer1MenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UnitsMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
     Friend WithEvents PortLabel As System.Windows.Forms.ToolStripLabel
     Friend WithEvents cmbPorts As System.Windows.Forms.ToolStripComboBox

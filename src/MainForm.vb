@@ -146,6 +146,74 @@ Public Class MainForm
         ShowPanel(PresAlarmPanel.GetInstance())
     End Sub
 
+    Private Sub AutoEventResponseMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles AutoEventResponseMenuItem.Click
+        ShowPanel(AER_Panel.GetInstance())
+    End Sub
+
+    Private Sub CalibrationMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CalibrationMenuItem.Click
+        ShowPanel(CalibrationPanel.GetInstance())
+    End Sub
+
+    Private Sub DeviceInformationMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DeviceInformationMenuItem.Click
+        ShowPanel(CopyFilePanel.GetInstance())
+    End Sub
+
+    Private Sub FFTSignalProcessingMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FFTSignalProcessingMenuItem.Click
+        ShowPanel(FFT_DSP_Panel.GetInstance())
+    End Sub
+
+    Private Sub GasDataMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GasDataMenuItem.Click
+        ShowPanel(GD_Panel.GetInstance())
+    End Sub
+
+    Private Sub GasTableMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles GasTableMenuItem.Click
+        ShowPanel(GasTablePanel.GetInstance())
+    End Sub
+
+    Private Sub LCDMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LCDMenuItem.Click
+        ShowPanel(LCD_Panel.GetInstance())
+    End Sub
+
+    Private Sub NaturalGasMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NaturalGasMenuItem.Click
+        ShowPanel(NG_Panel.GetInstance())
+    End Sub
+
+    Private Sub OptionalOutputsMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptionalOutputsMenuItem.Click
+        ShowPanel(OptOutPanel.GetInstance())
+    End Sub
+
+    Private Sub OtherGasMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OtherGasMenuItem.Click
+        ShowPanel(OtherGasPanel.GetInstance())
+    End Sub
+
+    Private Sub PulseOutputMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PulseOutputMenuItem.Click
+        ShowPanel(PulseOutput.GetInstance())
+    End Sub
+
+    Private Sub PWMSignalProcessingMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PWMSignalProcessingMenuItem.Click
+        ShowPanel(PWM_DSP_Panel.GetInstance())
+    End Sub
+
+    Private Sub SystemEventLogMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SystemEventLogMenuItem.Click
+        ShowPanel(SEL_Panel.GetInstance())
+    End Sub
+
+    Private Sub SystemEventMaskMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SystemEventMaskMenuItem.Click
+        ShowPanel(SEM_Panel.GetInstance())
+    End Sub
+
+    Private Sub TemperatureAlarmMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles TemperatureAlarmMenuItem.Click
+        ShowPanel(TempAlarmPanel.GetInstance())
+    End Sub
+
+    Private Sub Totalizer1MenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Totalizer1MenuItem.Click
+        ShowPanel(Total1Panel.GetInstance())
+    End Sub
+
+    Private Sub UnitsMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UnitsMenuItem.Click
+        ShowPanel(FindDirectoriesPanel.GetInstance())
+    End Sub
+
     Private Sub ShowPanel(ByVal panel As TaskPanelBase)
         TaskPanel.Controls.Clear()
         TaskPanel.Controls.Add(panel)

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings panel for the optional outputs, not shown by the program yet: the reply parsers write its
+''' Settings panel for the optional outputs. The Settings menu opens it; the reply parsers write its
 ''' controls only while panelInstance is set.
 ''' </summary>
 Public Class OptOutPanel
@@ -16,5 +16,21 @@ Public Class OptOutPanel
 
     Friend WithEvents cmbOptOut1 As New System.Windows.Forms.ComboBox
     Friend WithEvents cmbOptOut2 As New System.Windows.Forms.ComboBox
+
+    Public Sub New()
+        DescriptionTextBox.Text = "Reads what each optional digital output does."
+        GroupBox2.Text = "Optional Outputs"
+        Dim outputModes() As String = {"Disabled", "High Flow Alarm", "Low Flow Alarm", "Range Between H & L Flow", "Totalizer reading > limit", "Manual On"}
+        cmbOptOut1.Items.AddRange(outputModes)
+        cmbOptOut2.Items.AddRange(outputModes)
+        cmbOptOut1.Width = 200
+        cmbOptOut2.Width = 200
+        AddRow("Output 1:", cmbOptOut1)
+        AddRow("Output 2:", cmbOptOut2)
+    End Sub
+
+    Protected Overrides Function ReadCommands() As String()
+        Return {"r,1,s", "r,2,s"}
+    End Function
 
 End Class

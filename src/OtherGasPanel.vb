@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings panel for the other gas, not shown by the program yet: the reply parsers write its
+''' Settings panel for the other gas. The Settings menu opens it; the reply parsers write its
 ''' controls only while panelInstance is set.
 ''' </summary>
 Public Class OtherGasPanel
@@ -22,5 +22,22 @@ Public Class OtherGasPanel
     Friend WithEvents TextBox4 As New System.Windows.Forms.TextBox
     Friend WithEvents TextBox5 As New System.Windows.Forms.TextBox
     Friend WithEvents TextBox6 As New System.Windows.Forms.TextBox
+
+    Public Sub New()
+        DescriptionTextBox.Text = "Reads the other gas settings: the density mode and the values of its G, R, C, Z and W replies."
+        GroupBox2.Text = "Other Gas"
+        RadioButton1.Text = "0"
+        RadioButton2.Text = "Other"
+        AddRow("Density mode:", RadioButton1, RadioButton2)
+        AddRow("G:", TextBox1)
+        AddRow("R:", TextBox2)
+        AddRow("C:", TextBox3, TextBox4)
+        AddRow("Z:", TextBox5)
+        AddRow("W:", TextBox6)
+    End Sub
+
+    Protected Overrides Function ReadCommands() As String()
+        Return {"og,m", "og,g", "og,r", "og,c", "og,z", "og,w"}
+    End Function
 
 End Class

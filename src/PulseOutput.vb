@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings panel for the pulse output, not shown by the program yet: the reply parsers write its
+''' Settings panel for the pulse output. The Settings menu opens it; the reply parsers write its
 ''' controls only while panelInstance is set.
 ''' </summary>
 Public Class PulseOutput
@@ -20,5 +20,20 @@ Public Class PulseOutput
     Friend WithEvents txtAlarmHFL As New System.Windows.Forms.TextBox
     Friend WithEvents txtAlarmLFL As New System.Windows.Forms.TextBox
     Friend WithEvents txtStartFlow As New System.Windows.Forms.TextBox
+
+    Public Sub New()
+        DescriptionTextBox.Text = "Reads the pulse output: mode, start flow, units per pulse, active time and queue."
+        GroupBox2.Text = "Pulse Output"
+        RadioButton1.Text = "Enabled"
+        AddRow("Mode:", RadioButton1)
+        AddRow("Start flow:", txtStartFlow)
+        AddRow("Units per pulse:", txtAlarmHFL, lblHFU)
+        AddRow("Active time:", txtAlarmLFL)
+        AddRow("Queue:", lblPoutQueue)
+    End Sub
+
+    Protected Overrides Function ReadCommands() As String()
+        Return {"p,s", "p,q"}
+    End Function
 
 End Class

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Settings panel for the system event mask, not shown by the program yet: the reply parsers write its
+''' Settings panel for the system event mask. The Settings menu opens it; the reply parsers write its
 ''' controls only while panelInstance is set.
 ''' </summary>
 Public Class SEM_Panel
@@ -15,5 +15,17 @@ Public Class SEM_Panel
     End Function
 
     Friend chkMask() As System.Windows.Forms.CheckBox = Enumerable.Range(0, 16).Select(Function(i) New System.Windows.Forms.CheckBox()).ToArray()
+
+    Public Sub New()
+        DescriptionTextBox.Text = "Reads the system event mask: a bit is ticked when it is set."
+        GroupBox2.Text = "System Event Mask"
+        For i As Integer = 0 To 15
+            AddRow("Bit " & i & ":", chkMask(i))
+        Next
+    End Sub
+
+    Protected Overrides Function ReadCommands() As String()
+        Return {"dl", "sl,m"}
+    End Function
 
 End Class

@@ -106,6 +106,41 @@ Public Class JobTests
                    End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Each panel that the Settings menu opens queues its reads, and the reply to the first fills
+    ''' its control.
+    ''' </summary>
+    <Theory>
+    <InlineData("AutoEventResponseMenuItem", "dm d de", "DM:0008", "AER_Panel.chkMask(3)", "True")>
+    <InlineData("CalibrationMenuItem", "c,f c,p c,l c,t f cs,o", "CF:10", "CalibrationPanel.txtFSrange", "10")>
+    <InlineData("DeviceInformationMenuItem", "di mr,1 mr,2 mr,104 mr,108", "DI:10,Flow,4-20,0-5,2,5", "CopyFilePanel.lblMeterFullScale", "10")>
+    <InlineData("FFTSignalProcessingMenuItem", "ft,s ft,a ft,t ft,n ft,m ft,d", "FTS:3,0.6", "FFT_DSP_Panel.ComboBox1", "3")>
+    <InlineData("GasDataMenuItem", "g", "GD:28.01,-232.4,492.9,1", "GD_Panel.TextBox1", "28.01")>
+    <InlineData("GasTableMenuItem", "mr,104 mr,105 mr,108 mr,109 mr,110", "1.25", "GasTablePanel.lbGasStdDensity", "1.25")>
+    <InlineData("LCDMenuItem", "l,m l,t l,c l,b l,s mr,28", "LM:S", "LCD_Panel.ComboBox1", "S")>
+    <InlineData("NaturalGasMenuItem", "ng,m ng,d ng,g ng,f ng,r", "NGM:1", "NG_Panel.RadioButton2", "True")>
+    <InlineData("OptionalOutputsMenuItem", "r,1,s r,2,s", "R1H", "OptOutPanel.cmbOptOut1", "High Flow Alarm")>
+    <InlineData("OtherGasMenuItem", "og,m og,g og,r og,c og,z og,w", "OGM:0", "OtherGasPanel.RadioButton1", "True")>
+    <InlineData("PulseOutputMenuItem", "p,s p,q", "PS:E,10,0.5,100", "PulseOutput.txtStartFlow", "10")>
+    <InlineData("PWMSignalProcessingMenuItem", "sc,m sc,f sc,d sc,l", "SCM:A", "PWM_DSP_Panel.ComboBox1", "A")>
+    <InlineData("SystemEventLogMenuItem", "sl,s sl,l sl,r,0", "SLS:5,1", "SEL_Panel.NumericUpDown1", "4")>
+    <InlineData("SystemEventMaskMenuItem", "dl sl,m", "DL:0004", "SEM_Panel.chkMask(2)", "True")>
+    <InlineData("TemperatureAlarmMenuItem", "ta,s", "TAS:D,5,40,20,0", "TempAlarmPanel.txtAlarmHTL", "40")>
+    <InlineData("Totalizer1MenuItem", "u t,s t,r", "U:GAL/MIN", "Total1Panel.lblLFU", "GAL")>
+    <InlineData("UnitsMenuItem", "mr,23 mr,22 mr,24 mr,49 n k,s", "3600", "FindDirectoriesPanel.cmbTimeBase", "Hour")>
+    Public Sub SettingsMenuOpensThePanelThatReadsTheDevice(ByVal menuItem As String, ByVal reads As String, ByVal reply As String, ByVal place As String, ByVal expected As String)
+        OnUiThread(Sub()
+                       Dim form As MainForm = OpenMainForm()
+                       form.SettingsMenu.DropDownItems(menuItem).PerformClick()
+                       Assert.Equal(reads.Split(" "c), Queued())
+                       Assert.False(DirectCast(form.TaskPanel.Controls(0), TaskPanelBase).ExececuteMethodButton.Visible)
+
+                       Tick()
+                       Receive("!05," & reply & vbCr)
+                       Assert.Equal(expected, Read(place))
+                   End Sub)
+    End Sub
+
     <Fact>
     Public Sub GeneralSettingsPanelReadsTheDeviceAndSendsOnlyWhatChanged()
         OnUiThread(Sub()

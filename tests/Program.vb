@@ -62,8 +62,9 @@ Friend Module Program
         ComPorts.allGiDevices = New DeviceGeneralInfo(64) {}
         ComPorts.allPiDevices = New DeviceProcessInfo(64) {}
         ComPorts.myCommandInfo = New CommandInfo()
-        FUC_Panel.panelInstance = Nothing
-        PresAlarmPanel.panelInstance = Nothing
+        For Each panel As Type In GetType(TaskPanelBase).Assembly.GetTypes().Where(Function(t) t.IsSubclassOf(GetType(TaskPanelBase)))
+            panel.GetField("panelInstance").SetValue(Nothing, Nothing)
+        Next
         Frames.Clear()
 
         Form.Show()

@@ -135,4 +135,17 @@ Public Class RuleTests
                    End Sub)
     End Sub
 
+    <Fact>
+    Public Sub ResetValuesReadsThePanelAgainWithTheRecordChosen()
+        OnUiThread(Sub()
+                       Dim form As MainForm = OpenMainForm()
+                       form.SystemEventLogMenuItem.PerformClick()
+                       Tick()
+                       Receive("!05,SLS:5,1" & vbCr)
+
+                       SEL_Panel.panelInstance.ResetValuesButton.PerformClick()
+                       Assert.Equal({"sl,l", "sl,r,0", "sl,s", "sl,l", "sl,r,4"}, Queued())
+                   End Sub)
+    End Sub
+
 End Class
