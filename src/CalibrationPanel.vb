@@ -16,12 +16,13 @@ Public Class CalibrationPanel
 
     Friend WithEvents lblCalTimer As New System.Windows.Forms.Label
     Friend WithEvents numPUDelay As New System.Windows.Forms.NumericUpDown
+    Friend WithEvents txtFDatSTD As New System.Windows.Forms.TextBox
     Friend WithEvents txtFSrange As New System.Windows.Forms.TextBox
     Friend WithEvents txtHFcutOff As New System.Windows.Forms.TextBox
     Friend WithEvents txtLowFlowCO As New System.Windows.Forms.TextBox
 
     Public Sub New()
-        DescriptionTextBox.Text = "Reads the calibration settings: full scale, power-on delay, low flow cutoff, calibration timer and high frequency cutoff."
+        DescriptionTextBox.Text = "Reads the calibration settings: full scale, power-on delay, low flow cutoff, calibration timer, high frequency cutoff and flow at STD."
         GroupBox2.Text = "Calibration"
         numPUDelay.Maximum = 3600
         AddRow("Full scale flow (L/min):", txtFSrange)
@@ -29,6 +30,7 @@ Public Class CalibrationPanel
         AddRow("Low flow cutoff (%FS):", txtLowFlowCO)
         AddRow("Calibration timer:", lblCalTimer)
         AddRow("High frequency cutoff:", txtHFcutOff)
+        AddRow("Flow at STD:", txtFDatSTD)
     End Sub
 
     Protected Overrides Function ReadCommands() As String()

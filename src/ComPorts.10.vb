@@ -5,15 +5,14 @@ Partial Public Class ComPorts
 
 #Region "Send Message Processing Functions"
     ''' <summary>
-    ''' Parses a K reply whose format is chosen by myCommandInfo.Arguments(0). Every path returns
-    ''' False, because ExitOnError starts False and is only ever copied from GoodMsg while GoodMsg
-    ''' is still False.
+    ''' Parses a K reply whose format is chosen by myCommandInfo.Arguments(0). Returns True only
+    ''' when every field of that format was read.
     ''' </summary>
     Friend Function Process_K_Message(Reply As String) As Boolean
         Dim MsgFields As Integer ' Fields in the message
         Dim Ind As Integer
         Dim ExitOnError As Boolean = False
-        Dim NumReadings As Integer
+        Dim NumReadings As Integer = -1     'no format matched yet, so no count can match
         Dim de As String
         Dim iReply As String
         Dim GoodMsg As Boolean = False
@@ -26,7 +25,7 @@ Partial Public Class ComPorts
         NoFindDirPanel = (FindDirectoriesPanel.panelInstance Is Nothing)
 
         ' The match is case sensitive. Only "s", "D", "I" and "U" are handled, and any other
-        ' argument leaves NumReadings and MsgFields both at zero.
+        ' argument leaves NumReadings at -1.
         Select Case myCommandInfo.Arguments(0)
 
             ' Expected reply is "SK,mode,index,value", for example "SK,U,3,1.25". That gives mode
@@ -142,6 +141,7 @@ Partial Public Class ComPorts
                     ' fail the check.
                     If Reply = "KD" Then
                         allGiDevices(MainForm.CurDevInd).KfactorMode = "D"
+                        MsgFields = MsgFields + 1
                     Else
                         Console.WriteLine("Command is not: K,D")
                         ExitOnError = GoodMsg
@@ -220,6 +220,7 @@ Partial Public Class ComPorts
                             If Len(iReply) > 0 Then
                                 allGiDevices(MainForm.CurDevInd).KfactorMode = "U"
                                 allGiDevices(MainForm.CurDevInd).KFUserDefindVal = iReply
+                                MsgFields = MsgFields + 1
                             Else
                                 Console.WriteLine("Argument#1 is missing")
                                 ExitOnError = GoodMsg
@@ -238,8 +239,8 @@ Partial Public Class ComPorts
                 End If
         End Select
 
-        ' This only sets GoodMsg. The value returned is still ExitOnError.
         If MsgFields = NumReadings Then GoodMsg = True
+        ExitOnError = GoodMsg
 
 ' All error branches jump here and skip the field-count check.
 EndOfProc:

@@ -136,7 +136,7 @@ Partial Public Class ComPorts
         If StatesFound = NumOfStates Then
             FoundErr = True
         End If
-
+        Return FoundErr
     End Function
 
     ''' <summary>
@@ -217,7 +217,7 @@ Partial Public Class ComPorts
         If StatesFound = NumOfStates Then
             FoundErr = True
         End If
-
+        Return FoundErr
     End Function
 
     ''' <summary>
@@ -295,7 +295,7 @@ Partial Public Class ComPorts
         If StatesFound = NumOfStates Then
             FoundErr = True
         End If
-
+        Return FoundErr
     End Function
     ''' <summary>
     ''' Parse SL message and execute appropriate action on SEL and SEM panel
@@ -327,14 +327,14 @@ Partial Public Class ComPorts
 
         Dim maskByte As Byte
 
-        Dim NumOfStates As Integer
+        Dim NumOfStates As Integer = -1     'no layout matched yet, so no count can match
         Dim TempInt As Integer
         Dim EL_String As String
         Dim Temp_Index As Integer
 
         ' Arguments(0) picks the reply layout and NumOfStates, the number of fields a complete
-        ' reply must yield: s expects 2, r expects 3 and l expects 1. An argument not listed here
-        ' parses nothing.
+        ' reply must yield: s expects 2, r expects 3 (none for an empty record), m and l expect 1.
+        ' An argument not listed here parses nothing.
         Select Case myCommandInfo.Arguments(0)
             Case "s"
                 NumOfStates = 2
@@ -399,6 +399,7 @@ Partial Public Class ComPorts
                 End If
                 ''''''''''''''''''''''''''''''''''''End of sl,s-message
             Case "m"
+                NumOfStates = 1
                 ' With one argument the reply is a real-time event, and the 16 bits of "SLM:<hex>"
                 ' set the SEM_Panel check boxes. Without it the reply is part of an event log
                 ' dump, and the mask is parsed and counted but not shown.
@@ -500,6 +501,7 @@ Partial Public Class ComPorts
                     'Check if there is reply string has description about Errord
                     endIndex = InStr(Reply, delimiter)
                     If endIndex > 0 Then
+                        NumOfStates = 0     'an empty record has no fields
                         allGiDevices(MainForm.CurDevInd).SEL_Date = ""
                         allGiDevices(MainForm.CurDevInd).SEL_Time = ""
                         allGiDevices(MainForm.CurDevInd).SEL_Code = ""
@@ -671,7 +673,7 @@ Partial Public Class ComPorts
         If StatesFound = NumOfStates Then
             FoundErr = True
         End If
-
+        Return FoundErr
     End Function
     Friend Function Process_L_Message(ByVal Reply As String) As Boolean
         Dim State, MaskInt As Integer
@@ -695,7 +697,7 @@ Partial Public Class ComPorts
 
         Dim maskByte As Integer
 
-        Dim NumOfStates As Integer
+        Dim NumOfStates As Integer = -1     'no layout matched yet, so no count can match
 
         ' L replies are "LM", "LT", "LC", "LB" and "LS", each with one data field. Contrast,
         ' backlight and mask are stored in allGiDevices. Mode and the LT value only reach the
@@ -865,6 +867,7 @@ Partial Public Class ComPorts
                                     Next
                                 End If
                             End If
+                            StatesFound += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
                             Return FoundErr
@@ -882,7 +885,7 @@ Partial Public Class ComPorts
         If StatesFound = NumOfStates Then
             FoundErr = True
         End If
-
+        Return FoundErr
     End Function
 
 End Class

@@ -154,25 +154,24 @@ Partial Public Class ComPorts
                     End If
                 Case "23"
                     If Len(Reply) > 0 Then
-                        ' "M" is stored first, and the reply is decoded only when the panel is
-                        ' open. With the panel closed, the time base stays "M" whatever the reply
-                        ' says.
+                        ' "M" is stored first, and the reply is decoded whether or not the
+                        ' panel is open; only the combo waits for the panel.
                         allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "M"
+                        tmpStr = "Minute"
+                        ' Example: 1 gives Second/"S" and 3600 gives Hour/"H". Values other
+                        ' than 1, 60 and 3600 keep Minute/"M".
+                        Select Case Val(Reply)
+                            Case 1
+                                tmpStr = "Second"
+                                allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "S"
+                            Case 60
+                                tmpStr = "Minute"
+                                allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "M"
+                            Case 3600
+                                tmpStr = "Hour"
+                                allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "H"
+                        End Select
                         If Not lUnitEmpty Then
-                            tmpStr = "Minute"
-                            ' Example: 1 gives Second/"S" and 3600 gives Hour/"H". Values other
-                            ' than 1, 60 and 3600 keep Minute/"M".
-                            Select Case Val(Reply)
-                                Case 1
-                                    tmpStr = "Second"
-                                    allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "S"
-                                Case 60
-                                    tmpStr = "Minute"
-                                    allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "M"
-                                Case 3600
-                                    tmpStr = "Hour"
-                                    allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "H"
-                            End Select
                             FindDirectoriesPanel.GetInstance.cmbTimeBase.SelectedItem = tmpStr
                         End If
                     Else
@@ -211,10 +210,9 @@ Partial Public Class ComPorts
                 Case "5"
                     If Len(Reply) > 0 Then
                         allGiDevices(mainform.CurDevInd).TotalizerDP = Reply
-                        If Not lTypeEmpty Then
-                            ' CInt throws on non-numeric text, so the reply must be a number here.
-                            ' Values outside 0 to 5 are stored but leave the radio buttons
-                            ' unchanged.
+                        ' Values outside 0 to 5, and text that is not a number, are stored but
+                        ' leave the radio buttons unchanged.
+                        If Not lTypeEmpty And IsNumeric(Reply) Then
                             Select Case CInt(Reply)
                                 Case 0
                                     FUC_Panel.GetInstance.rbTDP0.Checked = True
@@ -280,9 +278,10 @@ Partial Public Class ComPorts
                     End If
                 Case "46"
                     If Len(Reply) > 0 Then
-                        ' Val accepts 0 to 5 and rejects anything else. A fractional reply such as
-                        ' "2.7" passes this check and is rounded by CInt to 3.
-                        If Val(Reply) >= 0 And Val(Reply) < 6 Then
+                        ' Numbers from 0 to 5 pass and anything else, text included, is rejected.
+                        ' A fractional reply such as "2.7" passes this check and is rounded by
+                        ' CInt to 3.
+                        If IsNumeric(Reply) And Val(Reply) >= 0 And Val(Reply) < 6 Then
                             allGiDevices(mainform.CurDevInd).DecimalPointPrecision = Reply
                             If Not lTypeEmpty Then
                                 ' Precision 0 to 3 all select the first button, 4 the second and 5
@@ -313,9 +312,9 @@ Partial Public Class ComPorts
                     End If
                 Case "48"
                     If Len(Reply) > 0 Then
-                        ' Only 0 to 2 pass. There is no Else branch, so out-of-range replies
+                        ' Only numbers from 0 to 2 pass. There is no Else branch, so other replies
                         ' change nothing and are not logged.
-                        If Val(Reply) >= 0 And Val(Reply) < 3 Then
+                        If IsNumeric(Reply) And Val(Reply) >= 0 And Val(Reply) < 3 Then
                             allGiDevices(mainform.CurDevInd).FlowReadingAveraging = Reply
                             If Not lTypeEmpty Then
                                 If CInt(allGiDevices(mainform.CurDevInd).FlowReadingAveraging) = 0 Then

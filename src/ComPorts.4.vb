@@ -57,7 +57,7 @@ Partial Public Class ComPorts
                             HW_RS485Find.NewAddressCheck_Request = False
                         End If
                     End If
-
+                    Fld = Fld + 1
                 Else
                     Console.WriteLine("Argument#1 is missing for 'N' command")
                     Exit Function
@@ -166,6 +166,7 @@ Partial Public Class ComPorts
                                             FUC_Panel.GetInstance.CheckBox1.Checked = False
                                         End If
                                     End If
+                                    Fld = Fld + 1
                                 Else
                                     Console.WriteLine("Argument#4 is missing for 'D' command")
                                 End If
@@ -188,6 +189,7 @@ Partial Public Class ComPorts
                                 allGiDevices(MainForm.CurDevInd).LCD_Diagnostic = "D"
                                 If NotFromFUC = False Then FUC_Panel.GetInstance.CheckBox1.Checked = False
                         End Select
+                        Fld = Fld + 1
                     End If
                 Else
                     Console.WriteLine("Argument#1 is missing for 'D' command")
@@ -257,6 +259,7 @@ Partial Public Class ComPorts
                             FUC_Panel.GetInstance.NumericUpDown1.Value = CInt(allGiDevices(MainForm.CurDevInd).LCD_BackLight)
                         End If
                     End If
+                    Fld = Fld + 1
                 Else
                     Console.WriteLine("Argument#1 is missing for 'B' command")
                     Exit Function

@@ -103,20 +103,16 @@ Partial Public Class ComPorts
 
                                                 If Len(mystring) > 0 Then
                                                     ma = mystring
-                                                    ' The latch is written to the device record only
-                                                    ' inside this check. With the panel closed,
-                                                    ' TempAlarmLatch keeps its previous value.
-                                                    If disableTAUpdate = False Then
-                                                        ' Val gives 0 for non-numeric text, so anything
-                                                        ' other than a number equal to 1 clears the latch.
-                                                        If Val(ma) = 1.0 Then
-                                                            allGiDevices(MainForm.CurDevInd).TempAlarmLatch = True
-                                                            TempAlarmPanel.GetInstance().CheckBox3.Checked = True
-                                                        Else
-                                                            allGiDevices(MainForm.CurDevInd).TempAlarmLatch = False
-                                                            TempAlarmPanel.GetInstance().CheckBox3.Checked = False
-                                                        End If
+                                                    ' Val gives 0 for non-numeric text, so anything
+                                                    ' other than a number equal to 1 clears the latch.
+                                                    If Val(ma) = 1.0 Then
+                                                        allGiDevices(MainForm.CurDevInd).TempAlarmLatch = True
+                                                        If disableTAUpdate = False Then TempAlarmPanel.GetInstance().CheckBox3.Checked = True
+                                                    Else
+                                                        allGiDevices(MainForm.CurDevInd).TempAlarmLatch = False
+                                                        If disableTAUpdate = False Then TempAlarmPanel.GetInstance().CheckBox3.Checked = False
                                                     End If
+                                                    argCount = argCount + 1
                                                 Else
                                                     Console.WriteLine("Argument#6 is missing")
                                                     Return myresult
@@ -389,18 +385,14 @@ Partial Public Class ComPorts
 
                                                 If Len(mystring) > 0 Then
                                                     ma = mystring
-                                                    ' The latch is written to the device record only
-                                                    ' inside this check. With the panel closed,
-                                                    ' PresAlarmLatch keeps its previous value.
-                                                    If disablePAUpdate = False Then
-                                                        If Val(ma) = 1.0 Then
-                                                            allGiDevices(MainForm.CurDevInd).PresAlarmLatch = True
-                                                            PresAlarmPanel.GetInstance().CheckBox3.Checked = True
-                                                        Else
-                                                            allGiDevices(MainForm.CurDevInd).PresAlarmLatch = False
-                                                            PresAlarmPanel.GetInstance().CheckBox3.Checked = False
-                                                        End If
+                                                    If Val(ma) = 1.0 Then
+                                                        allGiDevices(MainForm.CurDevInd).PresAlarmLatch = True
+                                                        If disablePAUpdate = False Then PresAlarmPanel.GetInstance().CheckBox3.Checked = True
+                                                    Else
+                                                        allGiDevices(MainForm.CurDevInd).PresAlarmLatch = False
+                                                        If disablePAUpdate = False Then PresAlarmPanel.GetInstance().CheckBox3.Checked = False
                                                     End If
+                                                    argCount = argCount + 1
                                                 Else
                                                     Console.WriteLine("Argument#6 is missing")
                                                     Return myresult

@@ -15,6 +15,7 @@ Partial Public Class ComPorts
         Dim Del1, Del2 As String
         Dim TotalisNotActive1, TotalisNotActive2 As Boolean
 
+        IndexBase = -1      'stays -1, so no count can match, when no branch takes the reply
         Del1 = ":"
         TotalisNotActive1 = False
         TotalisNotActive2 = False
@@ -118,6 +119,7 @@ Partial Public Class ComPorts
                                         Total1Panel.GetInstance().txtAlarmHFL.Text = allGiDevices(MainForm.CurDevInd).StartTotal1atFlow
                                     End If
                                     RemainStr = Microsoft.VisualBasic.Mid(RemainStr, StartPos + 1)
+                                    Argnum = Argnum + 1
                                     StartPos = InStr(RemainStr, Del2)
                                     If StartPos > 0 Then    'Start processing argument 4
                                         '  Total 1 VUnit or HUnit      
@@ -401,6 +403,7 @@ Partial Public Class ComPorts
                                         Total1Panel.GetInstance().CheckBox1.Checked = False
                                     End If
                                 End If
+                                Argnum = Argnum + 1
                             Else
                                 Console.WriteLine("Data Field #1 is missing")
                                 Return False

@@ -161,8 +161,8 @@ Partial Public Class ComPorts
                   If NoUpdateGUI = False Then
                     PulseOutput.GetInstance.txtAlarmLFL.Text = _
                     allGiDevices(MainForm.CurDevInd).POActiveTime
-                    ItemsInMsg = ItemsInMsg + 1
                   End If 'If NoUpdateGUI = False Then
+                  ItemsInMsg = ItemsInMsg + 1
 
                 Else
                   System.Console.WriteLine("Third ',' delimiter is missing")
@@ -205,8 +205,8 @@ Partial Public Class ComPorts
               If Len(TempString) > 0 Then
                 If NoUpdateGUI = False Then
                   PulseOutput.GetInstance.lblPoutQueue.Text = TempString
-                  ItemsInMsg = ItemsInMsg + 1
                 End If
+                ItemsInMsg = ItemsInMsg + 1
               Else
                 System.Console.WriteLine("Data Field is missing")
                 Exit Function
@@ -301,6 +301,7 @@ Partial Public Class ComPorts
 
         Else
           System.Console.WriteLine("Wrong number of arguments")
+          Exit Function
         End If
 
       Case "t" 'PT

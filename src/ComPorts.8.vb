@@ -403,7 +403,8 @@ Partial Public Class ComPorts
                 ' Process FT,S
                 '................................................
             Case "s"
-                ' NumOfCommands is 2, but the form without arguments counts only one field.
+                ' NumOfCommands is 2 for the query, and 1 for the set form, whose reply is the rate
+                ' alone.
                 NumOfCommands = 2
                 ' Reply: FTS:0 or 5 or 1,0.6
 
@@ -452,6 +453,7 @@ Partial Public Class ComPorts
                                 Return FTisSet
                             End If
                         Else
+                            NumOfCommands = 1
                             If Val(Reply2) >= 0 And Val(Reply2) <= 5 Then  'Check if value is within the range
                                 allGiDevices(MainForm.CurDevInd).FFT_SampleRate = Reply2
                                 IndexOfArgument += 1

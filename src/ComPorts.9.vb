@@ -413,7 +413,7 @@ Partial Public Class ComPorts
                     allGiDevices(MainForm.CurDevInd).FD_at_STD = str
                     If myCommandInfo.NumOfArg = 0 Then
                         If Not empty_panel Then
-                            CalibrationPanel.GetInstance().txtHFcutOff.Text = str
+                            CalibrationPanel.GetInstance().txtFDatSTD.Text = str
                         End If
                         'UPDATE CONFIG EDITOR
                         If EditConfig.ReadyToReadEE Then

@@ -67,6 +67,7 @@ Partial Public Class ComPorts
     Friend Shared TxQueue(MaxTxQueueLen) As String   'Array of queued commands
     Friend Shared TxQueueHeadIndex As Integer = 0       'where to start reading commands from TxQueue
     Friend Shared TxQueueTailIndex As Integer = 0       'Where to append incoming cmnds in TxQueue
+    Private Shared ReadOnly TxQueueLock As New Object   'The UI thread appends while the write callback removes the head
     Friend Shared noComPortsMessage As String = "No COM ports found. Please attach a COM-port device."
     Friend Shared Rx_TimeOutComPortsMessage As String = "No response from Slave device. Please check address or connection cable."
 
@@ -412,14 +413,16 @@ Partial Public Class ComPorts
 
         ' Holds at most 20 commands, in slots 0 to 19. The 21st call returns False and the command
         ' is lost unless the caller keeps it.
-        If TxQueueTailIndex < MaxTxQueueLen Then            'check if the queue is already full
-            TxQueue(TxQueueTailIndex) = textToWrite         'add this comand ot the next available TX Queue segment
-            TxQueueTailIndex += 1                           'move the Queue Tail to the next element
-            SendComandToTxQueue = True
-        Else
-            Console.WriteLine("TxQueue is overloaded: " + CStr(TxQueueTailIndex))
-            SendComandToTxQueue = False
-        End If
+        SyncLock TxQueueLock
+            If TxQueueTailIndex < MaxTxQueueLen Then            'check if the queue is already full
+                TxQueue(TxQueueTailIndex) = textToWrite         'add this comand ot the next available TX Queue segment
+                TxQueueTailIndex += 1                           'move the Queue Tail to the next element
+                SendComandToTxQueue = True
+            Else
+                Console.WriteLine("TxQueue is overloaded: " + CStr(TxQueueTailIndex))
+                SendComandToTxQueue = False
+            End If
+        End SyncLock
     End Function
 
     Friend Function GetTxCommandInfo(ByVal Command As String) As Boolean
@@ -559,10 +562,12 @@ Partial Public Class ComPorts
     ''' </summary>
     Friend Sub RecupTxQueue()
         Dim iTx As Integer
-        For iTx = 0 To 18
-            TxQueue(iTx) = TxQueue(iTx + 1)
-        Next
-        TxQueueTailIndex -= 1
+        SyncLock TxQueueLock
+            For iTx = 0 To 18
+                TxQueue(iTx) = TxQueue(iTx + 1)
+            Next
+            TxQueueTailIndex -= 1
+        End SyncLock
     End Sub
 
     Friend Function ProcessRxMessage(ByVal ReplyString As String) As Boolean

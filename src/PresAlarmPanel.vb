@@ -100,7 +100,8 @@ Public Class PresAlarmPanel
             If Val(txtAlarmLPL.Text) <> Val(allGiDevices(MainForm.CurDevInd).LowPresAlarmLimit) Then
                 Dim uleDesc As Double
                 uleDesc = Val(txtAlarmLPL.Text) * 6894.757
-                preAlarmLPLToSend = Format(uleDesc, "#######.#")
+                ' The low limit may be 0, so the format keeps one digit before the point.
+                preAlarmLPLToSend = Format(uleDesc, "######0.#")
 
                 SendComandToTxQueue("pa,l," & preAlarmLPLToSend)
             End If

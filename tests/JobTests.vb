@@ -62,6 +62,7 @@ Public Class JobTests
     ''' </summary>
     <Theory>
     <InlineData("mr,1", "123456", "MainForm.ToolStripStatusLabel6", "S/N: 123456")>
+    <InlineData("mr,23", "3600", "UDUnitTimeBase", "H")>
     <InlineData("mw,101,12.5", "MW,101,12.5", "MainForm.ToolStripStatusLabel12", "FS: 12.5 L/min")>
     <InlineData("di", "DI:10,Flow,4-20,0-5,2,5", "MainForm.ToolStripStatusLabel11", "POD: 5")>
     <InlineData("s", "S:12.5", "SavedSetPoint", "12.5")>
@@ -161,6 +162,13 @@ Public Class JobTests
                        Assert.Equal("12.5", panel.lblMaintTimer.Text)
                        Assert.False(form.ProgressBar1.Visible)
 
+                       For Each read As String In {"mr,46", "mr,48", "mr,5"}
+                           Exchange(read, "x")
+                       Next
+                       Assert.True(panel.rbDPP2.Checked)
+                       Assert.True(panel.RadioButton2.Checked)
+                       Assert.True(panel.rbTDP2.Checked)
+
                        panel.rbTDP4.Checked = True
                        panel.ExececuteMethodButton.PerformClick()
                        Assert.Equal({"mw,5,4"}, Queued())
@@ -184,8 +192,9 @@ Public Class JobTests
                        Assert.True(panel.CheckBox3.Checked)
 
                        panel.txtAlarmHPL.Text = "200"
+                       panel.txtAlarmLPL.Text = "0"
                        panel.ExececuteMethodButton.PerformClick()
-                       Assert.Equal({"pa,h,1378951.4"}, Queued())
+                       Assert.Equal({"pa,h,1378951.4", "pa,l,0"}, Queued())
                    End Sub)
     End Sub
 

@@ -105,6 +105,56 @@ Public Class RuleTests
                    End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Each parser reports a complete reply as read, layout by layout.
+    ''' </summary>
+    <Theory>
+    <InlineData("de", "DE:2A", "DE")>
+    <InlineData("dm", "DM:0004", "DM")>
+    <InlineData("dl", "DL:0004", "DL")>
+    <InlineData("sl,s", "SLS:5,1", "SL")>
+    <InlineData("sl,m", "SLM:0004", "SL")>
+    <InlineData("l,c", "LC:7", "L")>
+    <InlineData("l,s", "LS:5", "L")>
+    <InlineData("ta,s", "TAS:E,10,50,30,1", "TA")>
+    <InlineData("pa,s", "PAS:E,68947.57,689475.7,30,1", "PA")>
+    <InlineData("t,s", "TS:E,75.0,100,E", "T")>
+    <InlineData("t,w,E", "TW:E", "T")>
+    <InlineData("ft,s,3", "FTS:3", "FT")>
+    <InlineData("p,s", "PS:E,10,0.5,100", "P")>
+    Public Sub CompleteReplyIsReportedAsRead(ByVal command As String, ByVal reply As String, ByVal parser As String)
+        OnUiThread(Sub()
+                       Dim port As ComPorts = OpenMainForm().myComPort
+                       port.GetTxCommandInfo(command)
+                       Dim parse As Reflection.MethodInfo = GetType(ComPorts).GetMethod("Process_" & parser & "_Message", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                       Assert.True(CBool(parse.Invoke(port, {reply})))
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub QueueKeepsItsOrderWhileTheWriteCallbackTakesTheHead()
+        OnUiThread(Sub()
+                       Dim port As ComPorts = OpenMainForm().myComPort
+                       Dim clock As Diagnostics.Stopwatch = Diagnostics.Stopwatch.StartNew()
+                       Dim taken As New List(Of String)
+                       Dim taker As New Threading.Thread(Sub()
+                                                             Do While taken.Count < 20000 AndAlso clock.ElapsedMilliseconds < 5000
+                                                                 If Threading.Volatile.Read(ComPorts.TxQueueTailIndex) > 0 Then
+                                                                     taken.Add(ComPorts.TxQueue(0))
+                                                                     port.RecupTxQueue()
+                                                                 End If
+                                                             Loop
+                                                         End Sub)
+                       taker.Start()
+                       Dim sent As Integer = 0
+                       Do While sent < 20000 AndAlso clock.ElapsedMilliseconds < 5000
+                           If Threading.Volatile.Read(ComPorts.TxQueueTailIndex) < 20 AndAlso SendComandToTxQueue(CStr(sent + 1)) Then sent += 1
+                       Loop
+                       taker.Join()
+                       Assert.Equal(Enumerable.Range(1, 20000).Select(Function(i) CStr(i)), taken)
+                   End Sub)
+    End Sub
+
     <Fact>
     Public Sub PressureLimitsThatBreakARuleAreRefusedWithTheMessage()
         OnUiThread(Sub()
@@ -132,6 +182,19 @@ Public Class RuleTests
                            Assert.Contains(limits(2), shown)
                            Assert.Empty(Queued())
                        Next
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FlowAtStandardConditionsLeavesTheHighFrequencyCutoff()
+        OnUiThread(Sub()
+                       Dim form As MainForm = OpenMainForm()
+                       form.CalibrationMenuItem.PerformClick()
+                       ComPorts.TxQueueTailIndex = 0
+                       Exchange("cs,o", "CSO:10,900")
+                       Exchange("f", "D:1.25")
+                       Assert.Equal("900", Read("CalibrationPanel.txtHFcutOff"))
+                       Assert.Equal("1.25", Read("CalibrationPanel.txtFDatSTD"))
                    End Sub)
     End Sub
 
