@@ -20,8 +20,6 @@ Partial Public Class ComPorts
         Dim errPresent As Boolean
         Dim mask As Integer
         Dim bit As Integer
-        Dim lNonce As String
-        Dim lDecS As String
         Dim lDecNm As Boolean = False
         Dim lNameEmpty As Boolean = False
         Dim lUnitEmpty As Boolean = False

@@ -177,20 +177,15 @@ Partial Public Class ComPorts
         Dim HoldReply As String
         Dim Str2 As String
         Dim VV1 As Integer
-        Dim ArgNumOK As Integer
         Dim myCommaIs As String = ","
-        Dim myZero As Boolean = False
         Dim ReturnStatus As Boolean = False
         Dim myZPercent As Double
 
-
-        myZero = GasTablePanel.panelInstance Is Nothing
 
         ' Arguments(0) must exist. The subcommand letter is matched in either case.
         Select Case myCommandInfo.Arguments(0)
             Case "n", "N"   ' { Z,N } - Auto Zero Enable/Disable
                 If (myCommandInfo.NumOfArg = 1) Then
-                    ArgNumOK = 1
                     ' Z,N changes the stored status only after the device echoes "ZN" exactly.
                     If (Reply = "ZN") Then
                         allPiDevices(MainForm.CurDevInd).AutoZeroStatus = "N"
@@ -204,7 +199,6 @@ Partial Public Class ComPorts
                 End If
             Case "w", "W"   ' { Z,W } - Auto Zero now
                 If (myCommandInfo.NumOfArg = 1) Then
-                    ArgNumOK = 1
                     If (Reply = "ZW") Then
                         ' Do Nothing
                     Else
@@ -217,7 +211,6 @@ Partial Public Class ComPorts
                 End If
             Case "s", "S"   ' { Z,S } - Auto Zero Status message
                 If (myCommandInfo.NumOfArg = 1) Then
-                    ArgNumOK = 1
                     ' While a zero-now sequence runs and the status is still "N", this reply ends
                     ' the sequence. The status becomes "D", the timer stops so no further Z,S
                     ' polls are triggered, and the controls are enabled again.
@@ -318,7 +311,6 @@ Partial Public Class ComPorts
                 End If
             Case "v", "V"   ' { Z,V } - Zero Value
                 If (myCommandInfo.NumOfArg = 1) Then
-                    ArgNumOK = 1
                     VV1 = InStr(Reply, myCommaIs)  ' Comma found =>(ZV,#)
 
                     If (VV1 > 0) Then

@@ -318,7 +318,6 @@ Partial Public Class ComPorts
     ''' Handlers of UserInterfaceData must therefore marshal to the UI thread themselves.
     ''' </summary>
     Friend Sub WriteCompleted(ar As IAsyncResult)
-        Dim commandKey As String = DirectCast(ar.AsyncState, String)
         Dim del As WriteToComPortDelegate = DirectCast(DirectCast(ar, System.Runtime.Remoting.Messaging.AsyncResult).AsyncDelegate, WriteToComPortDelegate)
         ' EndInvoke gives WriteToComPort's return value. It also rethrows any exception that
         ' WriteToComPort did not catch.

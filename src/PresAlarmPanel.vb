@@ -5,10 +5,6 @@ Public Class PresAlarmPanel
     Inherits TaskPanelBase
 
     Public Shared panelInstance As PresAlarmPanel
-    Private searchResults As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
-    Private directory As String
-    Private recurse As Boolean
-    Private wildCards() As String
     Friend SetUpCompleted As Boolean = False
 
     Public Sub New()
@@ -74,7 +70,6 @@ Public Class PresAlarmPanel
     Private Sub ExececuteMethodButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExececuteMethodButton.Click
 
         Dim alarmMode As String
-        Dim destUnit As String
         Dim strToSend As String
         Dim preAlarmHPLToSend As String
         Dim preAlarmLPLToSend As String
@@ -143,8 +138,8 @@ Public Class PresAlarmPanel
     ''' </summary>
     Private Function CheckLimits(ByVal HiLimit As String, ByVal LowLimit As String) As Boolean
         Dim resultBool As Boolean = True
-        Dim AlarmHPL As Double = CDbl(Val(HiLimit))
-        Dim AlarmLPL As Double = CDbl(Val(LowLimit))
+        Dim AlarmHPL As Double = Val(HiLimit)
+        Dim AlarmLPL As Double = Val(LowLimit)
 
         If AlarmHPL > 1000 Or AlarmLPL > 1000 Then
             MessageBox.Show("Pressure Alarm Limits Values more than 1000 PSI: " + HiLimit + "   " + LowLimit + vbNewLine + "Please correct settings and try again!")
