@@ -19,7 +19,7 @@ Public Class FUC_Panel
     Friend SetUpCompleted As Boolean = False
 
 
-    Private Sub FindDirectories_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub FUC_Panel_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Me.SuspendLayout()
         GroupBox2.Name = "General Settings"

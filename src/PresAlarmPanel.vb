@@ -26,7 +26,7 @@ Public Class PresAlarmPanel
         Return panelInstance
     End Function
 
-    Private Sub FindDirectories_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub PresAlarmPanel_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.SuspendLayout()
 
         GroupBox2.Text = "Pressure Alarm"
@@ -73,30 +73,30 @@ Public Class PresAlarmPanel
         Dim strToSend As String
         Dim preAlarmHPLToSend As String
         Dim preAlarmLPLToSend As String
-        Dim needToCheckLimits As Boolean
+        Dim limitsAreValid As Boolean
 
         ' Holds True only when every limit check passes. On False nothing is sent, so mode, delay
         ' and latch changes are also held back until the limits are fixed.
-        needToCheckLimits = CheckLimits(txtAlarmHPL.Text, txtAlarmLPL.Text)
-        If needToCheckLimits Then
+        limitsAreValid = CheckLimits(txtAlarmHPL.Text, txtAlarmLPL.Text)
+        If limitsAreValid Then
 
             ' A limit is sent only when it differs from the value cached for the current device.
             ' Unchanged fields produce no command.
             If Val(txtAlarmHPL.Text) <> Val(allGiDevices(MainForm.CurDevInd).HighPresAlarmLimit) Then
-                Dim uleDesc As Double
+                Dim limitInPascals As Double
                 ' 6894.757 converts PSI to pascals, and the format keeps one decimal. For example,
                 ' 100 PSI is sent as "689475.7".
-                uleDesc = Val(txtAlarmHPL.Text) * 6894.757
-                preAlarmHPLToSend = Format(uleDesc, "#######.#")
+                limitInPascals = Val(txtAlarmHPL.Text) * 6894.757
+                preAlarmHPLToSend = Format(limitInPascals, "#######.#")
 
                 SendComandToTxQueue("pa,h," & preAlarmHPLToSend)
             End If
 
             If Val(txtAlarmLPL.Text) <> Val(allGiDevices(MainForm.CurDevInd).LowPresAlarmLimit) Then
-                Dim uleDesc As Double
-                uleDesc = Val(txtAlarmLPL.Text) * 6894.757
+                Dim limitInPascals As Double
+                limitInPascals = Val(txtAlarmLPL.Text) * 6894.757
                 ' The low limit may be 0, so the format keeps one digit before the point.
-                preAlarmLPLToSend = Format(uleDesc, "######0.#")
+                preAlarmLPLToSend = Format(limitInPascals, "######0.#")
 
                 SendComandToTxQueue("pa,l," & preAlarmLPLToSend)
             End If
