@@ -12,7 +12,7 @@ Partial Public Class ComPorts
         Dim StatesFound As Integer
         Dim Temp As String
         Dim endIndex As Integer
-        Dim FoundErr As Boolean = False
+        Dim AllStatesFound As Boolean = False
 
         Dim delimiter As String
 
@@ -75,17 +75,17 @@ Partial Public Class ComPorts
                         StatesFound += 1
                     Else
                         Console.WriteLine("Data Field #1 is missing")
-                        ' Every malformed reply leaves through one of these returns with FoundErr
+                        ' Every malformed reply leaves through one of these returns with AllStatesFound
                         ' still False.
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Command is not: DE")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
             Else
                 Console.WriteLine("Delimiter ':' is missing")
-                Return FoundErr
+                Return AllStatesFound
             End If
         ElseIf myCommandInfo.Arguments(0) = "r" Then
             endIndex = InStr(Reply, delimiter)
@@ -120,23 +120,23 @@ Partial Public Class ComPorts
                         StatesFound += 1
                     Else
                         Console.WriteLine("Data Field #1 is missing")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Command is not: DE")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
             Else
                 Console.WriteLine("Delimiter ':' is missing")
-                Return FoundErr
+                Return AllStatesFound
             End If
         End If
         ' Process DE message
 
         If StatesFound = NumOfStates Then
-            FoundErr = True
+            AllStatesFound = True
         End If
-        Return FoundErr
+        Return AllStatesFound
     End Function
 
     ''' <summary>
@@ -149,7 +149,7 @@ Partial Public Class ComPorts
         Dim StatesFound As Integer
         Dim Temp As String
         Dim endIndex As Integer
-        Dim FoundErr As Boolean = False
+        Dim AllStatesFound As Boolean = False
 
         Dim delimiter As String
 
@@ -201,23 +201,23 @@ Partial Public Class ComPorts
                     StatesFound += 1
                 Else
                     Console.WriteLine("Data Field #1 is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
             Else
                 Console.WriteLine("Command is not: DM")
-                Return FoundErr
+                Return AllStatesFound
             End If
         Else
             Console.WriteLine("Delimiter ':' is missing")
-            Return FoundErr
+            Return AllStatesFound
         End If
 
         'ACK only or r
 
         If StatesFound = NumOfStates Then
-            FoundErr = True
+            AllStatesFound = True
         End If
-        Return FoundErr
+        Return AllStatesFound
     End Function
 
     ''' <summary>
@@ -229,7 +229,7 @@ Partial Public Class ComPorts
         Dim StatesFound As Integer
         Dim Temp As String
         Dim endIndex As Integer
-        Dim FoundErr As Boolean = False
+        Dim AllStatesFound As Boolean = False
 
         Dim delimiter As String
 
@@ -279,23 +279,23 @@ Partial Public Class ComPorts
                     StatesFound += 1
                 Else
                     Console.WriteLine("Data Field #1 is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
             Else
                 Console.WriteLine("Command is not: DL")
-                Return FoundErr
+                Return AllStatesFound
             End If
         Else
             Console.WriteLine("Delimiter ':' is missing")
-            Return FoundErr
+            Return AllStatesFound
         End If
 
         'ACK only or r
 
         If StatesFound = NumOfStates Then
-            FoundErr = True
+            AllStatesFound = True
         End If
-        Return FoundErr
+        Return AllStatesFound
     End Function
     ''' <summary>
     ''' Parse SL message and execute appropriate action on SEL and SEM panel
@@ -305,7 +305,7 @@ Partial Public Class ComPorts
         Dim StatesFound As Integer
         Dim Temp As String
         Dim endIndex As Integer
-        Dim FoundErr As Boolean = False
+        Dim AllStatesFound As Boolean = False
 
         Dim delimiter As String
 
@@ -383,19 +383,19 @@ Partial Public Class ComPorts
                                 StatesFound += 1
                             Else
                                 Console.WriteLine("Data Field #2 is missing")
-                                Return FoundErr
+                                Return AllStatesFound
                             End If
                         Else
                             Console.WriteLine("Data Field #1 is missing")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Command is not: SL,S")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Delimiter ':' is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
                 ''''''''''''''''''''''''''''''''''''End of sl,s-message
             Case "m"
@@ -437,15 +437,15 @@ Partial Public Class ComPorts
                                 StatesFound += 1
                             Else
                                 Console.WriteLine("Data Field #1 is missing")
-                                Return FoundErr
+                                Return AllStatesFound
                             End If
                         Else
                             Console.WriteLine("Command is not: SL,M")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Delimiter ':' is missing")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     ''it means there is no index field
@@ -477,15 +477,15 @@ Partial Public Class ComPorts
                                 StatesFound += 1
                             Else
                                 Console.WriteLine("Data Field #1 is missing")
-                                Return FoundErr
+                                Return AllStatesFound
                             End If
                         Else
                             Console.WriteLine("Command is not: SL,M")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Delimiter ':' is missing")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
 
                 End If
@@ -597,20 +597,20 @@ Partial Public Class ComPorts
                                             End If 'len(temp) > 0
                                         Else
                                             Console.WriteLine("Data Field #3 is missing")
-                                            Return FoundErr
+                                            Return AllStatesFound
                                         End If 'Temp_Index > 0
                                     End If 'endIndex > 0
                                 Else
                                     Console.WriteLine("Data Field #2 is missing")
-                                    Return FoundErr
+                                    Return AllStatesFound
                                 End If
                             Else
                                 Console.WriteLine("Data Field #1 is missing")
-                                Return FoundErr
+                                Return AllStatesFound
                             End If
                         Else
                             Console.WriteLine("Delimiter ':' is missing")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     End If
                     '' done with SL,R case
@@ -654,33 +654,33 @@ Partial Public Class ComPorts
 
                             Else
                                 Console.WriteLine("Value of Loop Mode is out of range.")
-                                Return FoundErr
+                                Return AllStatesFound
                             End If
                         Else
                             Console.WriteLine("Argument#1 is missing")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Command is not: SL,L")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Delimiter ':' is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
         End Select
 
         If StatesFound = NumOfStates Then
-            FoundErr = True
+            AllStatesFound = True
         End If
-        Return FoundErr
+        Return AllStatesFound
     End Function
     Friend Function Process_L_Message(ByVal Reply As String) As Boolean
         Dim State, MaskInt As Integer
         Dim StatesFound As Integer
         Dim Temp As String
         Dim endIndex As Integer
-        Dim FoundErr As Boolean = False
+        Dim AllStatesFound As Boolean = False
 
         Dim delimiter As String
 
@@ -728,15 +728,15 @@ Partial Public Class ComPorts
                             StatesFound += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Command is not: L,M")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Delimiter ':' is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
             Case "t"
                 NumOfStates = 1
@@ -760,15 +760,15 @@ Partial Public Class ComPorts
                             StatesFound += 1
                         Else
                             Console.WriteLine("Data Field #1is missing")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Command is not: L,T")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Delimiter ':' is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
             Case "c"
                 NumOfStates = 1
@@ -795,15 +795,15 @@ Partial Public Class ComPorts
                             StatesFound += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Command is not: L,C")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Delimiter ':' is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
             Case "b"
                 NumOfStates = 1
@@ -825,15 +825,15 @@ Partial Public Class ComPorts
                             StatesFound += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Command is not: L,B")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Delimiter ':' is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
             Case "s"
                 NumOfStates = 1
@@ -870,22 +870,22 @@ Partial Public Class ComPorts
                             StatesFound += 1
                         Else
                             Console.WriteLine("Data Field #1 is missing")
-                            Return FoundErr
+                            Return AllStatesFound
                         End If
                     Else
                         Console.WriteLine("Command is not: L,S")
-                        Return FoundErr
+                        Return AllStatesFound
                     End If
                 Else
                     Console.WriteLine("Delimiter ':' is missing")
-                    Return FoundErr
+                    Return AllStatesFound
                 End If
         End Select
 
         If StatesFound = NumOfStates Then
-            FoundErr = True
+            AllStatesFound = True
         End If
-        Return FoundErr
+        Return AllStatesFound
     End Function
 
 End Class

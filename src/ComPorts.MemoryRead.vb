@@ -15,15 +15,16 @@ Partial Public Class ComPorts
         Dim Rvalue As Integer
         Dim DevIndex As Integer
         Dim InxS As Integer
-        Dim ObjEnabled As Boolean = False
+        Dim result As Boolean = False
         Dim tmpStr As String
         Dim errPresent As Boolean
+        Dim bCopyFilePanel_Closed As Boolean
         Dim mask As Integer
         Dim bit As Integer
-        Dim lDecNm As Boolean = False
-        Dim lNameEmpty As Boolean = False
-        Dim lUnitEmpty As Boolean = False
-        Dim lTypeEmpty As Boolean = False
+        Dim bGasTablePanel_Closed As Boolean = False
+        Dim bLCD_Panel_Closed As Boolean = False
+        Dim bFindDirectoriesPanel_Closed As Boolean = False
+        Dim bFUC_Panel_Closed As Boolean = False
         ' Returns True only for addresses 1, 2, 104 and 105 with valid data. The export,
         ' calibration and config paths always return False.
         If CF_Export.EE_Export_Active Then
@@ -94,59 +95,59 @@ Partial Public Class ComPorts
             If EE_Access.EE_Access_Active Then EE_Access.lblMR_Reply.Text = Reply
             ' Each flag is True when that panel has no open instance. GetInstance is only called
             ' on a panel whose flag is False.
-            errPresent = CopyFilePanel.panelInstance Is Nothing
-            lNameEmpty = LCD_Panel.panelInstance Is Nothing
-            lUnitEmpty = FindDirectoriesPanel.panelInstance Is Nothing
-            lTypeEmpty = FUC_Panel.panelInstance Is Nothing
-            lDecNm = GasTablePanel.panelInstance Is Nothing
+            bCopyFilePanel_Closed = CopyFilePanel.panelInstance Is Nothing
+            bLCD_Panel_Closed = LCD_Panel.panelInstance Is Nothing
+            bFindDirectoriesPanel_Closed = FindDirectoriesPanel.panelInstance Is Nothing
+            bFUC_Panel_Closed = FUC_Panel.panelInstance Is Nothing
+            bGasTablePanel_Closed = GasTablePanel.panelInstance Is Nothing
             Select Case myCommandInfo.Arguments(0)     ' cmd selection on processing of MR inputs - local only
                 Case "1"
                     ' A serial number needs more than 5 characters. Shorter replies are logged and
                     ' nothing is stored.
                     If Len(Reply) > 5 Then
-                        allGiDevices(mainform.CurDevInd).SerialNumber = Reply
+                        allGiDevices(MainForm.CurDevInd).SerialNumber = Reply
                         ' The status label is always updated outside a bulk run. During SyncAll it
                         ' is updated only when CurDevIndexTmp matches CurDevInd. During
                         ' RunAllPIupdate without SyncAll it is not updated.
-                        If Not mainform.RunAllPIupdateActive Then   ' not active
-                            If Not mainform.SyncAllActive Then
-                                mainform.ToolStripStatusLabel6.Text = "S/N: " & Reply ' store as Serial Number if populated
+                        If Not MainForm.RunAllPIupdateActive Then   ' not active
+                            If Not MainForm.SyncAllActive Then
+                                MainForm.ToolStripStatusLabel6.Text = "S/N: " & Reply ' store as Serial Number if populated
                             Else
-                                If mainform.CurDevIndexTmp = mainform.CurDevInd Then
-                                    mainform.ToolStripStatusLabel6.Text = "S/N: " & Reply
+                                If MainForm.CurDevIndexTmp = MainForm.CurDevInd Then
+                                    MainForm.ToolStripStatusLabel6.Text = "S/N: " & Reply
                                 End If
                             End If
                         Else ' device identification process is running
-                            If mainform.SyncAllActive Then
-                                If mainform.CurDevIndexTmp = mainform.CurDevInd Then
-                                    mainform.ToolStripStatusLabel6.Text = "S/N: " & Reply
+                            If MainForm.SyncAllActive Then
+                                If MainForm.CurDevIndexTmp = MainForm.CurDevInd Then
+                                    MainForm.ToolStripStatusLabel6.Text = "S/N: " & Reply
                                 End If
                             End If
                         End If
-                        If Not errPresent Then CopyFilePanel.GetInstance.lblSerialNumber.Text = allGiDevices(mainform.CurDevInd).SerialNumber
+                        If Not bCopyFilePanel_Closed Then CopyFilePanel.GetInstance.lblSerialNumber.Text = allGiDevices(MainForm.CurDevInd).SerialNumber
                         If EditConfig.ReadyToReadEE Then EditConfig.txtBoxes(0).Text = Reply
-                        ObjEnabled = True
+                        result = True
                     Else
                         Console.WriteLine("Data not valid: " & Reply) ' handle invalid reply
                     End If
                 Case "2"
                     If Len(Reply) > 5 Then
-                        allGiDevices(mainform.CurDevInd).ModelNumber = Reply
-                        If Not errPresent Then CopyFilePanel.GetInstance.lblModelNumber.Text = allGiDevices(mainform.CurDevInd).ModelNumber
-                        If EditConfig.ReadyToReadEE Then EditConfig.txtBoxes(1).Text = allGiDevices(mainform.CurDevInd).ModelNumber
-                        ObjEnabled = True
+                        allGiDevices(MainForm.CurDevInd).ModelNumber = Reply
+                        If Not bCopyFilePanel_Closed Then CopyFilePanel.GetInstance.lblModelNumber.Text = allGiDevices(MainForm.CurDevInd).ModelNumber
+                        If EditConfig.ReadyToReadEE Then EditConfig.txtBoxes(1).Text = allGiDevices(MainForm.CurDevInd).ModelNumber
+                        result = True
                     Else
                         Console.WriteLine("Data not valid: " & Reply)
                     End If
                 Case "8"
                     ' Only an interval of exactly 200 is shortened to 100. Any other interval is
                     ' left as is.
-                    If mainform.tmrTxQueue.Interval = 200 Then mainform.tmrTxQueue.Interval = 100
+                    If MainForm.tmrTxQueue.Interval = 200 Then MainForm.tmrTxQueue.Interval = 100
                     If EditConfig.ReadyToReadEE Then EditConfig.txtBoxes(2).Text = Reply
                 Case "22"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).UDUnitKfactor = Reply
-                        If Not lUnitEmpty Then FindDirectoriesPanel.GetInstance.txtUDUfactor.Text = allGiDevices(mainform.CurDevInd).UDUnitKfactor
+                        allGiDevices(MainForm.CurDevInd).UDUnitKfactor = Reply
+                        If Not bFindDirectoriesPanel_Closed Then FindDirectoriesPanel.GetInstance.txtUDUfactor.Text = allGiDevices(MainForm.CurDevInd).UDUnitKfactor
                     Else
                         Console.WriteLine("Data not valid: " & Reply)
                     End If
@@ -154,22 +155,22 @@ Partial Public Class ComPorts
                     If Len(Reply) > 0 Then
                         ' "M" is stored first, and the reply is decoded whether or not the
                         ' panel is open; only the combo waits for the panel.
-                        allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "M"
+                        allGiDevices(MainForm.CurDevInd).UDUnitTimeBase = "M"
                         tmpStr = "Minute"
                         ' Example: 1 gives Second/"S" and 3600 gives Hour/"H". Values other
                         ' than 1, 60 and 3600 keep Minute/"M".
                         Select Case Val(Reply)
                             Case 1
                                 tmpStr = "Second"
-                                allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "S"
+                                allGiDevices(MainForm.CurDevInd).UDUnitTimeBase = "S"
                             Case 60
                                 tmpStr = "Minute"
-                                allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "M"
+                                allGiDevices(MainForm.CurDevInd).UDUnitTimeBase = "M"
                             Case 3600
                                 tmpStr = "Hour"
-                                allGiDevices(mainform.CurDevInd).UDUnitTimeBase = "H"
+                                allGiDevices(MainForm.CurDevInd).UDUnitTimeBase = "H"
                         End Select
-                        If Not lUnitEmpty Then
+                        If Not bFindDirectoriesPanel_Closed Then
                             FindDirectoriesPanel.GetInstance.cmbTimeBase.SelectedItem = tmpStr
                         End If
                     Else
@@ -177,12 +178,12 @@ Partial Public Class ComPorts
                     End If
                 Case "24"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).UDUnitUseDensity = Reply
-                        If Not lUnitEmpty Then
+                        allGiDevices(MainForm.CurDevInd).UDUnitUseDensity = Reply
+                        If Not bFindDirectoriesPanel_Closed Then
                             ' Only "Y" checks the box. Any other text unchecks it.
-                            If allGiDevices(mainform.CurDevInd).UDUnitUseDensity = "N" Then
+                            If allGiDevices(MainForm.CurDevInd).UDUnitUseDensity = "N" Then
                                 FindDirectoriesPanel.GetInstance.chbUseDensity.Checked = False
-                            ElseIf allGiDevices(mainform.CurDevInd).UDUnitUseDensity = "Y" Then
+                            ElseIf allGiDevices(MainForm.CurDevInd).UDUnitUseDensity = "Y" Then
                                 FindDirectoriesPanel.GetInstance.chbUseDensity.Checked = True
                             Else
                                 FindDirectoriesPanel.GetInstance.chbUseDensity.Checked = False
@@ -193,8 +194,8 @@ Partial Public Class ComPorts
                     End If
                 Case "49"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).N2_RollBack = Reply
-                        If Not lUnitEmpty Then
+                        allGiDevices(MainForm.CurDevInd).N2_RollBack = Reply
+                        If Not bFindDirectoriesPanel_Closed Then
                             ' Only "E" checks the box.
                             If Reply = "E" Then
                                 FindDirectoriesPanel.GetInstance.CheckBox1.Checked = True
@@ -207,10 +208,10 @@ Partial Public Class ComPorts
                     End If
                 Case "5"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).TotalizerDP = Reply
+                        allGiDevices(MainForm.CurDevInd).TotalizerDP = Reply
                         ' Values outside 0 to 5, and text that is not a number, are stored but
                         ' leave the radio buttons unchanged.
-                        If Not lTypeEmpty And IsNumeric(Reply) Then
+                        If Not bFUC_Panel_Closed And IsNumeric(Reply) Then
                             Select Case CInt(Reply)
                                 Case 0
                                     FUC_Panel.GetInstance.rbTDP0.Checked = True
@@ -233,12 +234,12 @@ Partial Public Class ComPorts
 
                 Case "104"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).FD_at_STD = Reply      ' device function
-                        If Not errPresent Then CopyFilePanel.GetInstance.lblDeviceFunction.Text = allGiDevices(mainform.CurDevInd).FD_at_STD
-                        If Not lDecNm Then
-                            GasTablePanel.GetInstance.lbGasStdDensity.Text = allGiDevices(mainform.CurDevInd).FD_at_STD
+                        allGiDevices(MainForm.CurDevInd).FD_at_STD = Reply      ' device function
+                        If Not bCopyFilePanel_Closed Then CopyFilePanel.GetInstance.lblDeviceFunction.Text = allGiDevices(MainForm.CurDevInd).FD_at_STD
+                        If Not bGasTablePanel_Closed Then
+                            GasTablePanel.GetInstance.lbGasStdDensity.Text = allGiDevices(MainForm.CurDevInd).FD_at_STD
                         End If
-                        ObjEnabled = True
+                        result = True
                     Else
                         Console.WriteLine("Data not valid: " & Reply)
                     End If
@@ -252,9 +253,9 @@ Partial Public Class ComPorts
                             ' Anything other than "N" or "Y" after the colon is stored as "N". A
                             ' reply with no colon keeps the previous value.
                             If tmpStr = "N" Or tmpStr = "Y" Then
-                                allPiDevices(mainform.CurDevInd).BackDoorEnabled = tmpStr
+                                allPiDevices(MainForm.CurDevInd).BackDoorEnabled = tmpStr
                             Else
-                                allPiDevices(mainform.CurDevInd).BackDoorEnabled = "N"
+                                allPiDevices(MainForm.CurDevInd).BackDoorEnabled = "N"
                             End If
                         Else
                             Console.WriteLine("Delimiter missing for BackDoorEnabled reply:  " & Reply)
@@ -264,13 +265,11 @@ Partial Public Class ComPorts
                     End If
                 Case "105"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).CalibrationFluidName = Reply
-                        If Not errPresent Then
+                        allGiDevices(MainForm.CurDevInd).CalibrationFluidName = Reply
+                        If Not bGasTablePanel_Closed Then
+                            GasTablePanel.GetInstance.lbCalibrationGas.Text = allGiDevices(MainForm.CurDevInd).CalibrationFluidName
                         End If
-                        If Not lDecNm Then
-                            GasTablePanel.GetInstance.lbCalibrationGas.Text = allGiDevices(mainform.CurDevInd).CalibrationFluidName
-                        End If
-                        ObjEnabled = True
+                        result = True
                     Else
                         Console.WriteLine("Data not valid: " & Reply)
                     End If
@@ -280,19 +279,19 @@ Partial Public Class ComPorts
                         ' A fractional reply such as "2.7" passes this check and is rounded by
                         ' CInt to 3.
                         If IsNumeric(Reply) And Val(Reply) >= 0 And Val(Reply) < 6 Then
-                            allGiDevices(mainform.CurDevInd).DecimalPointPrecision = Reply
-                            If Not lTypeEmpty Then
+                            allGiDevices(MainForm.CurDevInd).DecimalPointPrecision = Reply
+                            If Not bFUC_Panel_Closed Then
                                 ' Precision 0 to 3 all select the first button, 4 the second and 5
                                 ' the third.
-                                If CInt(allGiDevices(mainform.CurDevInd).DecimalPointPrecision) <= 3 Then
+                                If CInt(allGiDevices(MainForm.CurDevInd).DecimalPointPrecision) <= 3 Then
                                     FUC_Panel.GetInstance.rbDPP1.Checked = True
                                     FUC_Panel.GetInstance.rbDPP2.Checked = False
                                     FUC_Panel.GetInstance.rbDPP3.Checked = False
-                                ElseIf CInt(allGiDevices(mainform.CurDevInd).DecimalPointPrecision) = 4 Then
+                                ElseIf CInt(allGiDevices(MainForm.CurDevInd).DecimalPointPrecision) = 4 Then
                                     FUC_Panel.GetInstance.rbDPP1.Checked = False
                                     FUC_Panel.GetInstance.rbDPP2.Checked = True
                                     FUC_Panel.GetInstance.rbDPP3.Checked = False
-                                ElseIf CInt(allGiDevices(mainform.CurDevInd).DecimalPointPrecision) = 5 Then
+                                ElseIf CInt(allGiDevices(MainForm.CurDevInd).DecimalPointPrecision) = 5 Then
                                     FUC_Panel.GetInstance.rbDPP1.Checked = False
                                     FUC_Panel.GetInstance.rbDPP2.Checked = False
                                     FUC_Panel.GetInstance.rbDPP3.Checked = True
@@ -313,17 +312,17 @@ Partial Public Class ComPorts
                         ' Only numbers from 0 to 2 pass. There is no Else branch, so other replies
                         ' change nothing and are not logged.
                         If IsNumeric(Reply) And Val(Reply) >= 0 And Val(Reply) < 3 Then
-                            allGiDevices(mainform.CurDevInd).FlowReadingAveraging = Reply
-                            If Not lTypeEmpty Then
-                                If CInt(allGiDevices(mainform.CurDevInd).FlowReadingAveraging) = 0 Then
+                            allGiDevices(MainForm.CurDevInd).FlowReadingAveraging = Reply
+                            If Not bFUC_Panel_Closed Then
+                                If CInt(allGiDevices(MainForm.CurDevInd).FlowReadingAveraging) = 0 Then
                                     FUC_Panel.GetInstance.RadioButton1.Checked = True
                                     FUC_Panel.GetInstance.RadioButton2.Checked = False
                                     FUC_Panel.GetInstance.RadioButton3.Checked = False
-                                ElseIf CInt(allGiDevices(mainform.CurDevInd).FlowReadingAveraging) = 1 Then
+                                ElseIf CInt(allGiDevices(MainForm.CurDevInd).FlowReadingAveraging) = 1 Then
                                     FUC_Panel.GetInstance.RadioButton1.Checked = False
                                     FUC_Panel.GetInstance.RadioButton2.Checked = True
                                     FUC_Panel.GetInstance.RadioButton3.Checked = False
-                                ElseIf CInt(allGiDevices(mainform.CurDevInd).FlowReadingAveraging) = 2 Then
+                                ElseIf CInt(allGiDevices(MainForm.CurDevInd).FlowReadingAveraging) = 2 Then
                                     FUC_Panel.GetInstance.RadioButton1.Checked = False
                                     FUC_Panel.GetInstance.RadioButton2.Checked = False
                                     FUC_Panel.GetInstance.RadioButton3.Checked = True
@@ -336,29 +335,25 @@ Partial Public Class ComPorts
 
                 Case "125"
                     If Len(Reply) > 0 Then
-                        If Not errPresent Then
-                        End If
-                        If Not lTypeEmpty Then
-                        End If
                         If EditConfig.ReadyToReadEE Then EditConfig.txtBoxes(7).Text = Reply
                     Else
                         Console.WriteLine("Data not valid: " & Reply)
                     End If
                 Case "108"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).GT_CalibrationDate = Reply
-                        If Not errPresent Then CopyFilePanel.GetInstance.lblTPOption.Text = allGiDevices(mainform.CurDevInd).GT_CalibrationDate
-                        If Not lDecNm Then
-                            GasTablePanel.GetInstance.lblDateCalibrated.Text = allGiDevices(mainform.CurDevInd).GT_CalibrationDate
+                        allGiDevices(MainForm.CurDevInd).GT_CalibrationDate = Reply
+                        If Not bCopyFilePanel_Closed Then CopyFilePanel.GetInstance.lblTPOption.Text = allGiDevices(MainForm.CurDevInd).GT_CalibrationDate
+                        If Not bGasTablePanel_Closed Then
+                            GasTablePanel.GetInstance.lblDateCalibrated.Text = allGiDevices(MainForm.CurDevInd).GT_CalibrationDate
                         End If
                     Else
                         Console.WriteLine("Data not valid: " & Reply)
                     End If
                 Case "110"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).OperGasKF_RelN2 = Reply
-                        If Not lDecNm Then
-                            GasTablePanel.GetInstance.lblOpGasKFRelN2.Text = allGiDevices(mainform.CurDevInd).OperGasKF_RelN2
+                        allGiDevices(MainForm.CurDevInd).OperGasKF_RelN2 = Reply
+                        If Not bGasTablePanel_Closed Then
+                            GasTablePanel.GetInstance.lblOpGasKFRelN2.Text = allGiDevices(MainForm.CurDevInd).OperGasKF_RelN2
                         End If
                     Else
                         Console.WriteLine("Data not valid: " & Reply)
@@ -377,10 +372,10 @@ Partial Public Class ComPorts
                     End If
                 Case "109"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).GT_CalDateDue = Reply
+                        allGiDevices(MainForm.CurDevInd).GT_CalDateDue = Reply
                         If EditConfig.ReadyToReadEE Then EditConfig.txtBoxes(12).Text = Reply
-                        If Not lDecNm Then
-                            GasTablePanel.GetInstance.lbDateCalibrationDue.Text = allGiDevices(mainform.CurDevInd).GT_CalDateDue
+                        If Not bGasTablePanel_Closed Then
+                            GasTablePanel.GetInstance.lbDateCalibrationDue.Text = allGiDevices(MainForm.CurDevInd).GT_CalDateDue
                         End If
                     Else
                         Console.WriteLine("Data not valid: " & Reply)
@@ -390,9 +385,9 @@ Partial Public Class ComPorts
                 Case "26"
                 Case "28"
                     If Len(Reply) > 0 Then
-                        allGiDevices(mainform.CurDevInd).LCD_Mask = Reply
+                        allGiDevices(MainForm.CurDevInd).LCD_Mask = Reply
 
-                        If Not lNameEmpty Then      ' populate mask on form for selected device
+                        If Not bLCD_Panel_Closed Then      ' populate mask on form for selected device
                             ' CInt throws on non-numeric text. Example: mask "5" sets bits 0 and
                             ' 2, so boxes 0 and 2 are checked and the rest cleared.
                             mask = CInt(Reply)    ' format to integer
@@ -414,7 +409,7 @@ Partial Public Class ComPorts
             End Select
         End If
 
-        Return ObjEnabled
+        Return result
     End Function
 
 End Class

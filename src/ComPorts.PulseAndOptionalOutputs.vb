@@ -18,10 +18,10 @@ Partial Public Class ComPorts
       ValflwValue = Val(PFS_Value) * 100  'Convert from % full scale to one decimal
     Else
       ' For engineering units, a PFS of "0.5" with full scale "200" and a factor of 1 gives 100.
-      ' The index must lie within myDblArray.
+      ' The index must lie within VolFlowEUFactors.
       ValflwValue = Val(PFS_Value) * _
       Val(allGiDevices(MainForm.CurDevInd).FullScaleFlow) * _
-      myDblArray(Val(allGiDevices(MainForm.CurDevInd).VolFlowEUindex))
+      VolFlowEUFactors(Val(allGiDevices(MainForm.CurDevInd).VolFlowEUindex))
     End If
 
 

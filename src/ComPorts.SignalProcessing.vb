@@ -35,16 +35,16 @@ Partial Public Class ComPorts
         Dim IndexOfArgument As Integer                        'Index into command array
         Dim End_Pos As Integer
 
-        Dim SCpanelIsOpen As Boolean
+        Dim SCpanelIsClosed As Boolean
         Dim NumOfCommands As Integer
         Dim dataVal As Integer
 
         ' The header ends at the first ':'. After that, ',' separates the arguments.
         StopPosition = ":"
-        SCpanelIsOpen = False
-        ' This flag is True when no DSP panel instance exists, so each "SCpanelIsOpen = False"
+        SCpanelIsClosed = False
+        ' This flag is True when no DSP panel instance exists, so each "SCpanelIsClosed = False"
         ' test below means the panel is present and its controls may be written.
-        SCpanelIsOpen = PWM_DSP_Panel.panelInstance Is Nothing
+        SCpanelIsClosed = PWM_DSP_Panel.panelInstance Is Nothing
         ' The letter sent as the first argument selects which reply header is expected. For
         ' example, "f" expects "SCF" and "d" expects "SCD".
         Select Case myCommandInfo.Arguments(0)          'Check which command it is
@@ -78,7 +78,7 @@ Partial Public Class ComPorts
                             ' the panel present; otherwise all three values are stored unchecked
                             ' and the method can still return True.
                             If (myCommandInfo.NumOfArg = 1) Then
-                                If SCpanelIsOpen = False Then
+                                If SCpanelIsClosed = False Then
                                     ' Val reads only the leading number and gives 0 for text with
                                     ' no digits. "12x" is checked as 12, and "abc" as 0, which
                                     ' passes every lower bound of 0.
@@ -102,7 +102,7 @@ Partial Public Class ComPorts
                                 sTmp = Left(Reply2, End_Pos - 1)            'Is 2nd argument
                                 allGiDevices(MainForm.CurDevInd).PWM_NRF_TimeLimit = sTmp
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If SCpanelIsOpen = False Then
+                                    If SCpanelIsClosed = False Then
                                         ' The time limit is accepted from 0 to 199, both
                                         ' inclusive.
                                         If Val(sTmp) <= 199 And Val(sTmp) >= 0 Then  'Check if value is within the range
@@ -122,7 +122,7 @@ Partial Public Class ComPorts
                                 If Len(sTmp) > 0 Then
                                     allGiDevices(MainForm.CurDevInd).PWM_NRF_ErrorLimit = sTmp
                                     If (myCommandInfo.NumOfArg = 1) Then
-                                        If SCpanelIsOpen = False Then
+                                        If SCpanelIsClosed = False Then
                                             ' The error limit must be below 10 rather than at most
                                             ' 10. It goes to a text box as received, so a
                                             ' fractional value such as 9.5 is shown unrounded.
@@ -174,7 +174,7 @@ Partial Public Class ComPorts
                             If sTmp = "N" Or sTmp = "F" Or sTmp = "A" Then
                                 allGiDevices(MainForm.CurDevInd).PWM_VortexFreqSource = sTmp
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If SCpanelIsOpen = False Then
+                                    If SCpanelIsClosed = False Then
                                         ' N, F and A map to combo indexes 0, 1 and 2, so the combo
                                         ' items must stay in that order.
                                         If sTmp = "N" Then
@@ -223,7 +223,7 @@ Partial Public Class ComPorts
                             If Val(sTmp) >= 0 And Val(sTmp) <= 500 Then
                                 allGiDevices(MainForm.CurDevInd).PWM_FlowDamping = sTmp
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If SCpanelIsOpen = False Then
+                                    If SCpanelIsClosed = False Then
 
                                         ' CInt rounds halves to even. A reply of "2.5" sets 2 and
                                         ' "3.5" sets 4.
@@ -267,7 +267,7 @@ Partial Public Class ComPorts
                             If sTmp = "E" Or sTmp = "D" Then
                                 allGiDevices(MainForm.CurDevInd).PWM_FlowLinearizer = sTmp
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If SCpanelIsOpen = False Then
+                                    If SCpanelIsClosed = False Then
                                         If sTmp = "E" Then
                                             ' Only RadioButton1 is set. For "D" it is cleared, and
                                             ' no other button is checked here.
@@ -321,14 +321,14 @@ Partial Public Class ComPorts
         Dim sTmp, Reply2 As String, StopPosition As String
         Dim IndexOfArgument As Integer                        'Index into command array
         Dim End_Pos As Integer                        'position of 2nd colun
-        Dim FTpanelIsOpen As Boolean
+        Dim FTpanelIsClosed As Boolean
         Dim NumOfCommands As Integer
 
         StopPosition = ":"            'Yes the first stop is ":"
-        FTpanelIsOpen = False
-        ' This flag is True when no FFT panel instance exists, so each "FTpanelIsOpen = False"
+        FTpanelIsClosed = False
+        ' This flag is True when no FFT panel instance exists, so each "FTpanelIsClosed = False"
         ' test below means the panel is present and its controls may be written.
-        FTpanelIsOpen = FFT_DSP_Panel.panelInstance Is Nothing
+        FTpanelIsClosed = FFT_DSP_Panel.panelInstance Is Nothing
         ' The letter sent as the first argument selects which reply header is expected. For
         ' example, "a" expects "FTA" and "t" expects "FTT".
         Select Case myCommandInfo.Arguments(0)           'Check which command it is
@@ -355,7 +355,7 @@ Partial Public Class ComPorts
                             ' "A" shows as Manual.
                             allGiDevices(MainForm.CurDevInd).FFT_AttMode = sTmp
                             If (myCommandInfo.NumOfArg = 1) Then
-                                If FTpanelIsOpen = False Then
+                                If FTpanelIsClosed = False Then
                                     If sTmp = "A" Then
                                         ' SelectedItem is set by text, so the combo must contain
                                         ' items spelled exactly "Automatic" and "Manual".
@@ -372,7 +372,7 @@ Partial Public Class ComPorts
                             If Len(sTmp) > 0 Then
                                 allGiDevices(MainForm.CurDevInd).FFT_TargetLevel = sTmp
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If FTpanelIsOpen = False Then
+                                    If FTpanelIsClosed = False Then
                                         If Val(sTmp) <= 4095 And Val(sTmp) >= 0 Then  'Check if value is within the range
                                             FFT_DSP_Panel.GetInstance().numFFT_TL.Value = Val(sTmp)
                                         Else
@@ -424,7 +424,7 @@ Partial Public Class ComPorts
                                 If Val(sTmp) >= 0 And Val(sTmp) <= 5 Then  'Check if value is within the range
                                     allGiDevices(MainForm.CurDevInd).FFT_SampleRate = sTmp
                                     If (myCommandInfo.NumOfArg = 1) Then
-                                        If FTpanelIsOpen = False Then
+                                        If FTpanelIsClosed = False Then
                                             ' The rate code 0 to 5 is used directly as the combo
                                             ' index, so the combo items must be in code order and
                                             ' number at least six.
@@ -434,7 +434,7 @@ Partial Public Class ComPorts
                                     IndexOfArgument += 1
                                     sTmp = Mid(Reply2, End_Pos + 1)
                                     If Len(sTmp) > 0 Then
-                                        If FTpanelIsOpen = False Then
+                                        If FTpanelIsClosed = False Then
                                             ' The second field is shown as received and is not
                                             ' stored for the device.
                                             FFT_DSP_Panel.GetInstance().lblSR.Text = sTmp 'I'll use this label if there is no sample rate input box
@@ -490,7 +490,7 @@ Partial Public Class ComPorts
                             If Val(sTmp) >= 0 And Val(sTmp) <= 4095 Then  'Check if value is within the range
                                 allGiDevices(MainForm.CurDevInd).FFT_TriggerLevel = sTmp
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If FTpanelIsOpen = False Then
+                                    If FTpanelIsClosed = False Then
 
                                         ' CInt rounds halves to even, so "100.5" sets 100.
                                         FFT_DSP_Panel.GetInstance().numFFTtrigLevel.Value = CInt(Val(sTmp))
@@ -534,7 +534,7 @@ Partial Public Class ComPorts
                             If Val(sTmp) >= 0 And Val(sTmp) <= 4095 Then  'Check if value is within the range
                                 allGiDevices(MainForm.CurDevInd).FFT_NoizeThresh = sTmp
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If FTpanelIsOpen = False Then
+                                    If FTpanelIsClosed = False Then
                                         FFT_DSP_Panel.GetInstance().numFFT_MNT.Value = CInt(Val(sTmp))
                                     End If
                                 End If
@@ -575,7 +575,7 @@ Partial Public Class ComPorts
                                 ' Unlike the other cases, the FT,M mode is not stored for the
                                 ' device. Only the panel shows it.
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If FTpanelIsOpen = False Then
+                                    If FTpanelIsClosed = False Then
                                         If sTmp = "E" Then
                                             FFT_DSP_Panel.GetInstance().RadioButton1.Checked = True
                                         Else
@@ -617,7 +617,7 @@ Partial Public Class ComPorts
                             If sTmp = "E" Or sTmp = "D" Then  'Check if value is within the range
                                 allGiDevices(MainForm.CurDevInd).FFT_DampingMode = sTmp
                                 If (myCommandInfo.NumOfArg = 1) Then
-                                    If FTpanelIsOpen = False Then
+                                    If FTpanelIsClosed = False Then
                                         If sTmp = "E" Then
                                             ' Only RadioButton4 is set. For "D" it is cleared, and
                                             ' no other button is checked here.

@@ -312,7 +312,7 @@ Partial Public Class ComPorts
                                 ' device's error counter has been cleared. Moving it first would
                                 ' clear the wrong device.
                                 MainForm.CurDevInd = MainForm.AllPIDevIndexes(MainForm.AllDev)
-                                MainForm.strCurrentAddress = allGiDevices(MainForm.CurDevInd).RS845Address
+                                MainForm.strCurrentAddress = allGiDevices(MainForm.CurDevInd).RS485Address
                                 MainForm.tmrAllPIRead.Start()
                             End If
                         End If

@@ -14,33 +14,33 @@ Partial Public Class ComPorts
     ''' with no colon or an empty value is only logged, and nothing is stored.
     ''' </summary>
     Friend Function Process_N_Message(ByVal Reply As String) As Boolean
-        Dim Residue As String, Fld As Integer, UpperCaseResidue As String, numd As Integer, NotFromFUC As Boolean, validator As String
+        Dim Residue As String, Fld As Integer, RemainStr As String, NumOfFields As Integer, NotFromFindDirectories As Boolean, delimiter As String
         Dim Ind As Integer
         Process_N_Message = False
-        validator = ":"
-        NotFromFUC = False
-        numd = 1
+        delimiter = ":"
+        NotFromFindDirectories = False
+        NumOfFields = 1
         ' True when FindDirectoriesPanel has no instance; its checkbox is only touched while that
         ' panel is open.
-        NotFromFUC = (FindDirectoriesPanel.panelInstance Is Nothing)   ' If FindDirectories panel is not open
-        Ind = InStr(Reply, validator)   ' Find first delimiter
+        NotFromFindDirectories = (FindDirectoriesPanel.panelInstance Is Nothing)   ' If FindDirectories panel is not open
+        Ind = InStr(Reply, delimiter)   ' Find first delimiter
         If Ind > 0 Then
             Residue = Left(Reply, Ind - 1)
             If Residue = "N" Then ' If the first parameter is "N"
-                UpperCaseResidue = Mid(Reply, Ind + 1)
-                If Len(UpperCaseResidue) > 0 Then
+                RemainStr = Mid(Reply, Ind + 1)
+                If Len(RemainStr) > 0 Then
                     If HW_RS485Find.SearchAddress_Active Then ' Generated from HW_RS485Find Form
                         ' During an address search, only a "D" or "E" reply counts as a device
                         ' answering; any other value is ignored and not stored.
-                        If UpperCaseResidue = "D" Or UpperCaseResidue = "E" Then
+                        If RemainStr = "D" Or RemainStr = "E" Then
                             HW_RS485Find.AddressFound = True
                             HW_RS485Find.lblReply.Text = Reply
                         End If
                     Else ' Generated from MainForm.
                         ' Outside a search, every non-empty value is stored, but only an exact "E"
                         ' ticks the checkbox; any other value clears it.
-                        allGiDevices(MainForm.CurDevInd).N2_RollBack = UpperCaseResidue
-                        If NotFromFUC = False Then
+                        allGiDevices(MainForm.CurDevInd).N2_RollBack = RemainStr
+                        If NotFromFindDirectories = False Then
                             If (allGiDevices(MainForm.CurDevInd).N2_RollBack = "E") Then
                                 FindDirectoriesPanel.GetInstance.CheckBox1.Checked = True
                             Else
@@ -72,7 +72,7 @@ Partial Public Class ComPorts
         End If
 
         ' Successful return (identical fields count)
-        If Fld = numd Then Process_N_Message = True
+        If Fld = NumOfFields Then Process_N_Message = True
     End Function
 
     ''' <summary>
@@ -81,35 +81,35 @@ Partial Public Class ComPorts
     ''' sent.
     ''' </summary>
     Friend Function Process_D_Message(ByVal Reply As String) As Boolean
-        Dim Residue As String, Fld As Integer, UpperCaseResidue As String, numd As Integer, NotFromAER As Boolean, NotFromFUC As Boolean
-        Dim validator As String
+        Dim Residue As String, Fld As Integer, RemainStr As String, NumOfFields As Integer, NotFromAER As Boolean, NotFromFUC As Boolean
+        Dim delimiter As String
         Dim bitmask, result, bitind As Integer
-        Dim LCD_diagi As Byte
+        Dim bit As Byte
         Process_D_Message = False
-        validator = ":"
+        delimiter = ":"
         NotFromFUC = False
         NotFromAER = False
-        numd = 1
+        NumOfFields = 1
         ' Both flags are read when the reply arrives, so a panel opened later will not show these
         ' values until the next reply.
         NotFromAER = AER_Panel.panelInstance Is Nothing
         NotFromFUC = FUC_Panel.panelInstance Is Nothing
 
         Dim Ind As Integer
-        Ind = InStr(Reply, validator)
+        Ind = InStr(Reply, delimiter)
     If Ind > 0 Then 'Find delimeter
         Residue = Left(Reply, Ind - 1)  ' Get 1st field
             If Residue = "D" Then   'If the first filed is D
             ' Get the other fields
-            UpperCaseResidue = Mid(Reply, Ind + 1)
-                If Len(UpperCaseResidue) > 0 Then   ' There is Arg#1
+            RemainStr = Mid(Reply, Ind + 1)
+                If Len(RemainStr) > 0 Then   ' There is Arg#1
                     If myCommandInfo.NumOfArg = 0 Then
-                        validator = ","
-                        Ind = InStr(UpperCaseResidue, validator)    ' Find first comma
+                        delimiter = ","
+                        Ind = InStr(RemainStr, delimiter)    ' Find first comma
                         If Ind > 0 Then
                             Dim tempstr As String
                             Dim bitmaski As Integer
-                            Residue = Left(UpperCaseResidue, Ind - 1)
+                            Residue = Left(RemainStr, Ind - 1)
                             ' Stored as the raw hex text, before it is parsed.
                             allPiDevices(MainForm.CurDevInd).DiagnosticEventReg = Residue
                             tempstr = Residue
@@ -126,23 +126,23 @@ Partial Public Class ComPorts
                             Else ' Generated from AER
                                 ' Only bits 0 to 9 are shown, so Ulabels must hold at least 10
                                 ' labels; higher bits are ignored.
-                                For LCD_diagi = 0 To 9
-                                    bitmask = &H1 << LCD_diagi
+                                For bit = 0 To 9
+                                    bitmask = &H1 << bit
                                     bitind = bitmask And bitmaski
                                     If bitind > 0 Then
-                                        AER_Panel.GetInstance.Ulabels(LCD_diagi).Text = "X"
-                                        AER_Panel.GetInstance.Ulabels(LCD_diagi).ForeColor = Color.Red
+                                        AER_Panel.GetInstance.Ulabels(bit).Text = "X"
+                                        AER_Panel.GetInstance.Ulabels(bit).ForeColor = Color.Red
                                     Else
-                                        AER_Panel.GetInstance.Ulabels(LCD_diagi).Text = "O"
-                                        AER_Panel.GetInstance.Ulabels(LCD_diagi).ForeColor = Color.Green
+                                        AER_Panel.GetInstance.Ulabels(bit).Text = "O"
+                                        AER_Panel.GetInstance.Ulabels(bit).ForeColor = Color.Green
                                     End If
                                 Next
                             End If
-                            UpperCaseResidue = Mid(UpperCaseResidue, Ind + 1)
-                            Ind = InStr(UpperCaseResidue, validator)    ' Find 2nd comma
+                            RemainStr = Mid(RemainStr, Ind + 1)
+                            Ind = InStr(RemainStr, delimiter)    ' Find 2nd comma
                             If Ind > 0 Then
                                 Dim tempstr2 As String
-                                Residue = Left(UpperCaseResidue, Ind - 1)
+                                Residue = Left(RemainStr, Ind - 1)
                                 tempstr2 = Residue  ' This Arg#2 is LED diag and shows in two parts
                                 ' The second field carries its own colon, and only the text after
                                 ' that colon is kept. If the colon is missing, the previous LED
@@ -156,9 +156,9 @@ Partial Public Class ComPorts
                                 End If
                                 ' The last field is everything after the second comma, including
                                 ' any further commas.
-                                UpperCaseResidue = Mid(UpperCaseResidue, Ind + 1)
-                                If Len(UpperCaseResidue) > 0 Then   ' There is Arg#3
-                                    allGiDevices(MainForm.CurDevInd).LCD_Diagnostic = UpperCaseResidue
+                                RemainStr = Mid(RemainStr, Ind + 1)
+                                If Len(RemainStr) > 0 Then   ' There is Arg#3
+                                    allGiDevices(MainForm.CurDevInd).LCD_Diagnostic = RemainStr
                                     If NotFromFUC = False Then   ' Generated from FUC
                                         If allGiDevices(MainForm.CurDevInd).LCD_Diagnostic = "E" Then
                                             FUC_Panel.GetInstance.CheckBox1.Checked = True
@@ -205,7 +205,7 @@ Partial Public Class ComPorts
         End If
 
         ' Successful return (identical fields count)
-        If Fld = numd Then Process_D_Message = True
+        If Fld = NumOfFields Then Process_D_Message = True
     End Function
 
     ''' <summary>
@@ -213,29 +213,29 @@ Partial Public Class ComPorts
     ''' and is clamped to 0.
     ''' </summary>
     Friend Function Process_B_Message(ByVal Reply As String) As Boolean
-        Dim Residue As String, Fld As Integer, UpperCaseResidue As String, numd As Integer, NotFromFUC As Boolean
+        Dim Residue As String, Fld As Integer, RemainStr As String, NumOfFields As Integer, NotFromFUC As Boolean
         Dim value As Double, temp As Double
-        Dim validator As String
+        Dim delimiter As String
         Process_B_Message = False
-        validator = ":"
+        delimiter = ":"
         NotFromFUC = False
-        numd = 1
+        NumOfFields = 1
 
         NotFromFUC = (FUC_Panel.panelInstance Is Nothing)
 
         Dim Ind As Integer
-        Ind = InStr(Reply, validator)
+        Ind = InStr(Reply, delimiter)
         If Ind > 0 Then 'Find delimeter
             Residue = Left(Reply, Ind - 1)  ' Get 1st field
             If Residue = "B" Then   'If the first filed is B
                 ' Get the other fields
-                UpperCaseResidue = Mid(Reply, Ind + 1)
-                If Len(UpperCaseResidue) > 0 Then   ' There is Arg#1
+                RemainStr = Mid(Reply, Ind + 1)
+                If Len(RemainStr) > 0 Then   ' There is Arg#1
                     If myCommandInfo.NumOfArg = 0 Then
                         ' A query reply is a percentage scaled to the 0 to 4095 range before the
                         ' shared conversion; e.g. 100 gives 4095, then (4095 - 2095) / 20 = 100,
                         ' and 75 gives 3071.25, then 48.8.
-                        value = (4095 * Val(UpperCaseResidue) / 100)
+                        value = (4095 * Val(RemainStr) / 100)
                         temp = (value - 2095) / 20
                         ' Counts below 2095 would go negative, so they show as 0. There is no
                         ' upper clamp.
@@ -251,7 +251,7 @@ Partial Public Class ComPorts
                     Else
                         ' After a set command, the reply is already a raw count; e.g. 3095 gives
                         ' (3095 - 2095) / 20 = 50.
-                        value = Val(UpperCaseResidue)
+                        value = Val(RemainStr)
                         temp = (value - 2095) / 20
                         If temp < 0 Then temp = 0
                         allGiDevices(MainForm.CurDevInd).LCD_BackLight = Format(temp, "#0.#")
@@ -274,36 +274,36 @@ Partial Public Class ComPorts
         End If
 
         ' Successful return (identical fields count)
-        If Fld = numd Then Process_B_Message = True
+        If Fld = NumOfFields Then Process_B_Message = True
     End Function
 
     ''' <summary>
     ''' Parses "U:&lt;units&gt;" when the command had at most one argument, or
     ''' "U:&lt;EU&gt;,&lt;K&gt;,&lt;units&gt;,&lt;density&gt;" otherwise. Only the single-field form
-    ''' raises Fld to numd, so only that form returns True.
+    ''' raises Fld to NumOfFields, so only that form returns True.
     ''' </summary>
     Friend Function Process_U_Message(ByVal Reply As String) As Boolean
-        Dim Residue As String, Fld As Integer, UpperCaseResidue As String, numd As Integer
+        Dim Residue As String, Fld As Integer, RemainStr As String, NumOfFields As Integer
         Dim u2, u3, u4 As String
-        Dim NotFromDevInfo As Boolean, NotFromTM2 As Boolean
+        Dim NotFromFindDirectories As Boolean, NotFromTotal1 As Boolean
         Dim k As Integer
-        Dim validator As String
+        Dim delimiter As String
         Process_U_Message = False
-        validator = ":"
-        NotFromDevInfo = False
-        NotFromTM2 = False
-        numd = 1
+        delimiter = ":"
+        NotFromFindDirectories = False
+        NotFromTotal1 = False
+        NumOfFields = 1
 
         Dim Ind As Integer
-        Ind = InStr(Reply, validator)
-        NotFromDevInfo = (FindDirectoriesPanel.panelInstance Is Nothing)
-        NotFromTM2 = (Total1Panel.panelInstance Is Nothing)
+        Ind = InStr(Reply, delimiter)
+        NotFromFindDirectories = (FindDirectoriesPanel.panelInstance Is Nothing)
+        NotFromTotal1 = (Total1Panel.panelInstance Is Nothing)
         If Ind > 0 Then 'Find delimeter
             Residue = Left(Reply, Ind - 1)  ' Get 1st field
             If Residue = "U" Then   'If the first filed is U
                 ' Get the other fields
-                UpperCaseResidue = Mid(Reply, Ind + 1)
-                If Len(UpperCaseResidue) > 0 Then   ' There is Arg#1
+                RemainStr = Mid(Reply, Ind + 1)
+                If Len(RemainStr) > 0 Then   ' There is Arg#1
                     If myCommandInfo.NumOfArg <= 1 Then  ' Env. units
                         Fld = Fld + 1       ' Env. units
                         ' The three gates pick which device is written. With no sync and no
@@ -311,22 +311,22 @@ Partial Public Class ComPorts
                         ' written only when CurDevIndexTmp matches it. During run-all, a device is
                         ' written while the devices are not yet synchronized.
                         If (MainForm.SyncAllActive = False And MainForm.RunAllPIupdateActive = False) Then
-                            allGiDevices(MainForm.CurDevInd).VolFlowUnits = UpperCaseResidue
-                            MainForm.ToolStripStatusLabel13.Text = "EU:" & UpperCaseResidue
+                            allGiDevices(MainForm.CurDevInd).VolFlowUnits = RemainStr
+                            MainForm.ToolStripStatusLabel13.Text = "EU:" & RemainStr
                         ElseIf MainForm.RunAllPIupdateActive = False Then
                             If MainForm.CurDevIndexTmp = MainForm.CurDevInd Then
-                                allGiDevices(MainForm.CurDevInd).VolFlowUnits = UpperCaseResidue
-                                MainForm.ToolStripStatusLabel13.Text = "EU:" & UpperCaseResidue
+                                allGiDevices(MainForm.CurDevInd).VolFlowUnits = RemainStr
+                                MainForm.ToolStripStatusLabel13.Text = "EU:" & RemainStr
                             End If
                         End If
                         ' Unlike the four-field form, the units are stored here even when
                         ' CurDevIndexTmp differs; only the status bar waits for a match.
                         If MainForm.RunAllPIupdateActive Then
                             If MainForm.AllDevSynchronized = False Then
-                                allGiDevices(MainForm.CurDevInd).VolFlowUnits = UpperCaseResidue
+                                allGiDevices(MainForm.CurDevInd).VolFlowUnits = RemainStr
                                 If MainForm.CurDevIndexTmp = MainForm.CurDevInd Then
-                                    allGiDevices(MainForm.CurDevInd).VolFlowUnits = UpperCaseResidue
-                                    MainForm.ToolStripStatusLabel13.Text = "EU:" & UpperCaseResidue
+                                    allGiDevices(MainForm.CurDevInd).VolFlowUnits = RemainStr
+                                    MainForm.ToolStripStatusLabel13.Text = "EU:" & RemainStr
                                 End If
                             End If
                         End If
@@ -336,17 +336,17 @@ Partial Public Class ComPorts
                         If MainForm.RunAllPIupdateActive Then
                             If MainForm.AllPI_TM2_Request Then
                                 If MainForm.CurDevIndexTmp = MainForm.AllPI_TM2_Index Then
-                                    allGiDevices(MainForm.AllPI_TM2_Index).VolFlowUnits = UpperCaseResidue
-                                    MainForm.ToolStripStatusLabel13.Text = "EU:" & UpperCaseResidue
+                                    allGiDevices(MainForm.AllPI_TM2_Index).VolFlowUnits = RemainStr
+                                    MainForm.ToolStripStatusLabel13.Text = "EU:" & RemainStr
                                 Else
-                                    allGiDevices(MainForm.AllPI_TM2_Index).VolFlowUnits = UpperCaseResidue
+                                    allGiDevices(MainForm.AllPI_TM2_Index).VolFlowUnits = RemainStr
                                 End If
                                 MainForm.EU_All_PI_Command = ""
                                 MainForm.AllPI_TM2_Request = False
                             End If
                         End If
                         myCommandInfo.ValidationField = "U"   ' used for distinction from T#1 command nrenclature (01xxxx)
-                        If NotFromDevInfo = False Then
+                        If NotFromFindDirectories = False Then
                             Dim u5 As String
 
                             ' Reads the stored units, which the gates above may have left
@@ -365,20 +365,20 @@ Partial Public Class ComPorts
 
                             FindDirectoriesPanel.panelInstance.cmbVolUnits.SelectedItem = u5
                         End If
-                        If NotFromTM2 = False Then
-                            validator = "/"
-                            UpperCaseResidue = allGiDevices(MainForm.CurDevInd).VolFlowUnits
-                            k = InStr(UpperCaseResidue, validator)
+                        If NotFromTotal1 = False Then
+                            delimiter = "/"
+                            RemainStr = allGiDevices(MainForm.CurDevInd).VolFlowUnits
+                            k = InStr(RemainStr, delimiter)
                             If k > 0 Then
                                 ' Both labels get the text before the first "/"; e.g. "GAL/MIN"
                                 ' shows "GAL".
-                                Residue = Left(UpperCaseResidue, k - 1)  'LFU = flow rate units, TVEU = total volume units
+                                Residue = Left(RemainStr, k - 1)  'LFU = flow rate units, TVEU = total volume units
                                 Total1Panel.GetInstance.lblTVEU.Text = Residue
                                 Total1Panel.GetInstance.lblLFU.Text = Residue
                             Else
                                 ' Exact match, including the two trailing spaces; any other unit
                                 ' without "/" shows the literal "%*s".
-                                If UpperCaseResidue = "USER  " Then
+                                If RemainStr = "USER  " Then
                                     Total1Panel.GetInstance.lblTVEU.Text = "UD"
                                     Total1Panel.GetInstance.lblLFU.Text = "UD"
                                 Else
@@ -388,37 +388,37 @@ Partial Public Class ComPorts
                             End If
                         End If
                     Else                ' Processing four strings
-                        validator = ","
-                        Ind = InStr(UpperCaseResidue, validator)
+                        delimiter = ","
+                        Ind = InStr(RemainStr, delimiter)
                         If Ind > 0 Then
-                            Residue = Left(UpperCaseResidue, Ind - 1)  ' EU(K)
+                            Residue = Left(RemainStr, Ind - 1)  ' EU(K)
                             u4 = Residue
-                            UpperCaseResidue = Mid(UpperCaseResidue, Ind + 1)
-                            Ind = InStr(UpperCaseResidue, validator)
+                            RemainStr = Mid(RemainStr, Ind + 1)
+                            Ind = InStr(RemainStr, delimiter)
                             If Ind > 0 Then
-                                Residue = Left(UpperCaseResidue, Ind - 1)    ' UD (K) Only
+                                Residue = Left(RemainStr, Ind - 1)    ' UD (K) Only
                                 u3 = Residue
-                                UpperCaseResidue = Mid(UpperCaseResidue, Ind + 1)
-                                Ind = InStr(UpperCaseResidue, validator)
+                                RemainStr = Mid(RemainStr, Ind + 1)
+                                Ind = InStr(RemainStr, delimiter)
                                 If Ind > 0 Then
-                                    Residue = Left(UpperCaseResidue, Ind - 1)     ' UD(units) e.g. ft3 or the EU in case of not UD
+                                    Residue = Left(RemainStr, Ind - 1)     ' UD(units) e.g. ft3 or the EU in case of not UD
                                     u2 = Residue
-                                    UpperCaseResidue = Mid(UpperCaseResidue, Ind + 1)   ' the last is the EU
-                                    If Len(UpperCaseResidue) > 0 Then
+                                    RemainStr = Mid(RemainStr, Ind + 1)   ' the last is the EU
+                                    If Len(RemainStr) > 0 Then
                                         ' The names map in reverse field order: the first field is
                                         ' the EU, the second the K factor, the third the time
                                         ' base, and the last is stored as use density.
                                         If (MainForm.SyncAllActive = False And MainForm.RunAllPIupdateActive = False) Then
                                             allGiDevices(MainForm.CurDevInd).VolFlowUnits = u4
                                             MainForm.ToolStripStatusLabel13.Text = "EU:" & u4
-                                            allGiDevices(MainForm.CurDevInd).UDUnitUseDensity = UpperCaseResidue
+                                            allGiDevices(MainForm.CurDevInd).UDUnitUseDensity = RemainStr
                                             allGiDevices(MainForm.CurDevInd).UDUnitTimeBase = u2
                                             allGiDevices(MainForm.CurDevInd).UDUnitKfactor = u3
                                         ElseIf MainForm.RunAllPIupdateActive = False Then
                                             If MainForm.CurDevIndexTmp = MainForm.CurDevInd Then
                                                 allGiDevices(MainForm.CurDevInd).VolFlowUnits = u4
                                                 MainForm.ToolStripStatusLabel13.Text = "EU:" & u4
-                                                allGiDevices(MainForm.CurDevInd).UDUnitUseDensity = UpperCaseResidue
+                                                allGiDevices(MainForm.CurDevInd).UDUnitUseDensity = RemainStr
                                                 allGiDevices(MainForm.CurDevInd).UDUnitTimeBase = u2
                                                 allGiDevices(MainForm.CurDevInd).UDUnitKfactor = u3
                                             End If
@@ -473,7 +473,7 @@ Partial Public Class ComPorts
         End If
 
         ' Successful return (identical fields count)
-        If Fld = numd Then Process_U_Message = True
+        If Fld = NumOfFields Then Process_U_Message = True
     End Function
 
 #End Region

@@ -32,13 +32,11 @@ Partial Public Class ComPorts
     Friend Shared PSPsetPoint(MaxSteps) As String
     Friend Shared PSPtime(MaxSteps) As String
     Friend Shared PSPmask(MaxSteps) As Boolean
-    Friend myDblArray() As Double
+    Friend VolFlowEUFactors() As Double
 
 
     Public Sub New()
-        With Me
-            .myDblArray = {0D, 0.0166666, (1), (60), (1440), 0.0000166, 0.001, 0.06, 1.44, 0.0005886, 0.035315, 2.1189, 50.8536, 0.0044029, 0.264172, 15.8505, 380.412, 0.0036661, 0.2199691, 13.198301, 316.759232, 0.0000000166, 0.000001, 0.00006, 0.00144, 0.00010483, 0.0062898, 0.3773928, 9.0574286, 1}
-        End With
+        VolFlowEUFactors = {0D, 0.0166666, 1, 60, 1440, 0.0000166, 0.001, 0.06, 1.44, 0.0005886, 0.035315, 2.1189, 50.8536, 0.0044029, 0.264172, 15.8505, 380.412, 0.0036661, 0.2199691, 13.198301, 316.759232, 0.0000000166, 0.000001, 0.00006, 0.00144, 0.00010483, 0.0062898, 0.3773928, 9.0574286, 1}
     End Sub
 
     Friend WriteToComPortDelegate1 As New WriteToComPortDelegate(AddressOf WriteToComPort)
