@@ -52,8 +52,6 @@ Partial Public Class ComPorts
                             ' False.
                             allGiDevices(MainForm.CurDevInd).LowFreqCutOff = MsgPart
                             If myCommandInfo.NumOfArg = 1 Then
-                                If Not empty_panel Then
-                                End If
                                 'UPDATE CONFIG EDITOR
                                 If EditConfig.ReadyToReadEE Then
                                     EditConfig.txtBoxes(9).Text = MsgPart ' LF
@@ -107,8 +105,6 @@ Partial Public Class ComPorts
                             ' replies write to the same field.
                             allGiDevices(MainForm.CurDevInd).DeviceFunction = str
                             If myCommandInfo.NumOfArg = 1 Then
-                                If Not empty_panel Then
-                                End If
                             End If
                             ArgCount = ArgCount + 1
                         Else
@@ -546,8 +542,6 @@ Partial Public Class ComPorts
                             ' the new T in place and returns False.
                             allGiDevices(MainForm.CurDevInd).STD_T = MsgPart
                             If myCommandInfo.NumOfArg = 1 Then
-                                If Not empty_panel Then
-                                End If
                             End If
                             ArgCount = ArgCount + 1
 
@@ -557,8 +551,6 @@ Partial Public Class ComPorts
                             If Microsoft.VisualBasic.Len(MsgPart) > 0 Then
                                 allGiDevices(MainForm.CurDevInd).STD_P = MsgPart
                                 If myCommandInfo.NumOfArg = 1 Then
-                                    If Not empty_panel Then
-                                    End If
                                 End If
                                 ArgCount = ArgCount + 1
                             Else
@@ -590,8 +582,6 @@ Partial Public Class ComPorts
                             MsgPart = Microsoft.VisualBasic.Left(str, DelimPos - 1)
                             allGiDevices(MainForm.CurDevInd).Normal_T = MsgPart
                             If myCommandInfo.NumOfArg = 1 Then
-                                If Not empty_panel Then
-                                End If
                             End If
                             ArgCount = ArgCount + 1
 
@@ -599,8 +589,6 @@ Partial Public Class ComPorts
                             If Microsoft.VisualBasic.Len(MsgPart) > 0 Then
                                 allGiDevices(MainForm.CurDevInd).Normal_P = MsgPart
                                 If myCommandInfo.NumOfArg = 1 Then
-                                    If Not empty_panel Then
-                                    End If
                                 End If
                                 ArgCount = ArgCount + 1
                             Else
@@ -632,8 +620,6 @@ Partial Public Class ComPorts
                             MsgPart = Microsoft.VisualBasic.Left(str, DelimPos - 1)
                             allGiDevices(MainForm.CurDevInd).Actual_T = MsgPart
                             If myCommandInfo.NumOfArg = 1 Then
-                                If Not empty_panel Then
-                                End If
                                 'UPDATE EditConfig
                                 If EditConfig.ReadyToReadEE Then
                                     ' Only the FP,C pair is copied into the config editor, at
@@ -648,8 +634,6 @@ Partial Public Class ComPorts
                             If Microsoft.VisualBasic.Len(MsgPart) > 0 Then
                                 allGiDevices(MainForm.CurDevInd).Actual_P = MsgPart
                                 If myCommandInfo.NumOfArg = 1 Then
-                                    If Not empty_panel Then
-                                    End If
                                     'UPDATE EditConfig
                                     If EditConfig.ReadyToReadEE Then
                                         EditConfig.txtBoxes(12).Text = allGiDevices(MainForm.CurDevInd).Actual_P
