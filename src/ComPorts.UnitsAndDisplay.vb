@@ -97,11 +97,11 @@ Partial Public Class ComPorts
 
         Dim Ind As Integer
         Ind = InStr(Reply, delimiter)
-    If Ind > 0 Then 'Find delimeter
-        Residue = Left(Reply, Ind - 1)  ' Get 1st field
+        If Ind > 0 Then 'Find delimeter
+            Residue = Left(Reply, Ind - 1)  ' Get 1st field
             If Residue = "D" Then   'If the first filed is D
-            ' Get the other fields
-            RemainStr = Mid(Reply, Ind + 1)
+                ' Get the other fields
+                RemainStr = Mid(Reply, Ind + 1)
                 If Len(RemainStr) > 0 Then   ' There is Arg#1
                     If myCommandInfo.NumOfArg = 0 Then
                         delimiter = ","
